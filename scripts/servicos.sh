@@ -1,0 +1,46 @@
+#!/bin/bash
+# Instala o que falta e inicia os servidores e substitutos de que o programa e os testes precisam.
+# Uso: source scripts/servicos.sh; depois chame as funções (ou scripts/iniciar.sh, que chama todas).
+RAIZ="$(cd "$(dirname "${BASH_SOURCE[0]}")/.." && pwd)"
+export MONO_IOMAP=all
+
+instalar_pacotes() {
+  local falta=""
+  for p in mono-complete xvfb xauth mariadb-server cups printer-driver-cups-pdf fonts-dejavu-core openssl; do
+    dpkg -s "$p" >/dev/null 2>&1 || falta="$falta $p"
+  done
+  if [ -n "$falta" ]; then
+    apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq $falta >/dev/null
+  fi
+}
+
+# MariaDB em 127.0.0.1:3306; cria o banco (nome em $1) a partir de db/schema.sql se ainda não existe.
+iniciar_banco() {
+  local banco="${1:-taltatix}"
+  if ! mysqladmin ping --silent 2>/dev/null; then
+    mkdir -p /run/mysqld && chown mysql:mysql /run/mysqld
+    (mysqld_safe --user=mysql --bind-address=127.0.0.1 --port=3306 >/dev/null 2>&1 &)
+    for _ in $(seq 60); do mysqladmin ping --silent 2>/dev/null && break; sleep 1; done
+  fi
+  mysql -e "CREATE USER IF NOT EXISTS 'taltatix'@'127.0.0.1' IDENTIFIED BY 'taltatix';
+            CREATE USER IF NOT EXISTS 'taltatix'@'localhost' IDENTIFIED BY 'taltatix';
+            GRANT ALL ON \`taltatix%\`.* TO 'taltatix'@'127.0.0.1'; GRANT ALL ON \`taltatix%\`.* TO 'taltatix'@'localhost';"
+  if ! mysql -e "USE $banco" 2>/dev/null; then
+    mysql -e "CREATE DATABASE $banco CHARACTER SET utf8mb4" && mysql "$banco" < "$RAIZ/db/schema.sql"
+    return 10
+  fi
+}
+
+# Xvfb quando não há tela.
+iniciar_tela() {
+  if [ -z "${DISPLAY:-}" ]; then
+    export DISPLAY=:77
+    pgrep -f "Xvfb :77" >/dev/null || (Xvfb :77 -screen 0 1280x1024x24 >/dev/null 2>&1 &)
+    sleep 1
+  fi
+}
+
+compilar() {
+  dotnet build "$RAIZ/tests/tests.vbproj" -v q -nologo | grep -E "error|Warn|Elapsed" || true
+  dotnet build "$RAIZ/tests/tests.vbproj" -v q -nologo >/dev/null
+}
