@@ -44,3 +44,15 @@ compilar() {
   dotnet build "$RAIZ/tests/tests.vbproj" -v q -nologo | grep -E "error|Warn|Elapsed" || true
   dotnet build "$RAIZ/tests/tests.vbproj" -v q -nologo >/dev/null
 }
+
+PASTA_PROGRAMA="$RAIZ/src/bin/Debug/net48"
+
+# Pastas que o programa usa com outro nome (\NFCE\..., C:\taltatix): o Windows não diferencia
+# maiúsculas nem tem letras de unidade aqui; links ligam os nomes às pastas de criaDiretorios.
+preparar_pastas() {
+  local p="$1"
+  mkdir -p "$p/nfce/envio/qrcode" "$p/nfce/envio/concretizadas" "$p/nfce/envio/recibo" "$p/nfce/cancelamento" \
+           "$p/nfce/inutilizacao" "$p/nfce/PDF" "$p/C:/taltatix"
+  ln -sfn nfce "$p/NFCE"; ln -sfn cancelamento "$p/nfce/CANCELAMENTO"; ln -sfn inutilizacao "$p/nfce/INUTILIZACAO"
+  ln -sfn C: "$p/c:"
+}

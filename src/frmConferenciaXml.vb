@@ -586,7 +586,7 @@ Public Class frmConferenciaXml
 
                         ' The file is written first because Assinar signs it on disk. The signed
                         ' content is then reloaded into xmlinut.
-                        Dim PathXmlInut As String = BLL.funcoes.DiretorioAplicativo() & "\NFCE\INUTILIZACAO\" & "NFCE_INUT-" & inutD.nroInicio & "-" & inutD.nroFinal & ".XML"
+                        Dim PathXmlInut As String = Global.BLL.funcoes.DiretorioAplicativo() & "\NFCE\INUTILIZACAO\" & "NFCE_INUT-" & inutD.nroInicio & "-" & inutD.nroFinal & ".XML"
                         xmlinut.Save(PathXmlInut)
 
                         If assinar.Assinar(PathXmlInut, "infInut") Then

@@ -270,6 +270,13 @@ Partial Public Class frmPrincipal
     Private Sub ConfiguraçãoToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ConfiguraçãoToolStripMenuItem.Click
         Dim frm As New frmConfiguracao
         frm.ShowDialog()
+        mostraTipoEmissao()
+    End Sub
+
+    ''' <summary>
+    ''' Mostra no alto da janela se a emissão é normal ou em contingência, e desde quando.
+    ''' </summary>
+    Private Sub mostraTipoEmissao()
         If empresaGlobal.emContingencia = "S" Then
             lblTipoemissao.Text = "Emissão em contingência, data contingência: " & empresaGlobal.dataEntradaContingencia
             lblTipoemissao.ForeColor = Color.Red
@@ -280,6 +287,37 @@ Partial Public Class frmPrincipal
             lblTipoemissao.Location = New Point(356, 9)
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' Junta o que nada mais inicia: pastas, tipo de emissão, CNPJs da inutilização, a
+    ''' troca de CNPJ pendente (antes de qualquer envio), a thread de conciliação da contingência,
+    ''' os timers de envio e do PAF-ECF, o envio de xmls por e-mail e o ECF.
+    ''' </summary>
+    Private Sub frmPrincipal_Load(sender As Object, e As EventArgs) Handles Me.Load
+        criaDiretorios()
+        mostraTipoEmissao()
+        cbxCnpj.Items.Add(empresaGlobal.cnpj)
+        For Each cnpjAux In {lojaglobal.CNPJAUX, lojaglobal.CNPJAUX3}.Where(Function(c) c.Trim.Length > 0)
+            cbxCnpj.Items.Add(cnpjAux)
+        Next
+        cbxCnpj.SelectedIndex = 0
+        If configBLL.RetornaTrocasCNPJ().Exists(Function(t) t.feito = "N") Then
+            Dim frm As New FrmTrocaCNPJ(empresaGlobal)
+            frm.ShowDialog()
+            If FrmTrocaCNPJ.Feito Then
+                atualizaInfo()
+            End If
+        End If
+        threadContingencia = New Thread(AddressOf conciliaContingencia)
+        threadContingencia.Start()
+        timerEnvio.Enabled = True
+        TimerPafEcf.Enabled = True
+        If configGlobal.EnvioXmlNFCE = "S" Then
+            te = New Thread(AddressOf envioXMl)
+            te.Start()
+        End If
+        VerificaECF()
     End Sub
 
     Private Sub btnCancelarNFCe_Click(sender As Object, e As EventArgs) Handles btnCancelarNFCe.Click

@@ -173,10 +173,10 @@ Partial Public Class frmPrincipal
         Dim nota As New Types.NFe.NFCeType
         Dim emp As New Types.empresaType
         Try
-            ' This needs a selected row with a numeric id in column 0. Otherwise the click does
-            ' nothing.
+            ' This needs a selected row with a numeric note number in column 0. Otherwise the
+            ' click does nothing. The note is found by its key in column 2.
             If Not IsNothing(dgvCanceladas.CurrentRow) AndAlso IsNumeric(dgvCanceladas.CurrentRow.Cells(0).Value) Then
-                nota = nfBLL.selecionar(, dgvCanceladas.CurrentRow.Cells(0).Value, "")
+                nota = nfBLL.selecionar(Types.NFe.filtroId.chave, 0, dgvCanceladas.CurrentRow.Cells(2).Value)
                 impressoraBll.imprimirCancelamentoDANF(nota, empresaGlobal, configGlobal)
             End If
         Catch ex As Exception
