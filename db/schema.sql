@@ -219,7 +219,7 @@ CREATE TABLE ecfimprimir (
   arquivo VARCHAR(255) NOT NULL DEFAULT '',
   datamovimentoreducaoz VARCHAR(10) NOT NULL DEFAULT '',
   enviosefaz CHAR(1) NOT NULL DEFAULT '',
-  recibosefaz VARCHAR(40) NOT NULL DEFAULT ''
+  reciboenviosefaz VARCHAR(40) NOT NULL DEFAULT ''
 );
 
 CREATE TABLE estoquemensal (
@@ -227,7 +227,7 @@ CREATE TABLE estoquemensal (
   arquivo VARCHAR(255) NOT NULL DEFAULT '',
   mes INT NOT NULL,
   ano INT NOT NULL,
-  recibosefaz VARCHAR(40) NOT NULL DEFAULT ''
+  reciboenviosefaz VARCHAR(40) NOT NULL DEFAULT ''
 );
 
 CREATE TABLE respostablocox (
