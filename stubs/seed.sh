@@ -13,6 +13,8 @@ XML
 cat > "$PASTA/estoquemensal/EM-$(date +%m%Y).xml" <<XML
 <?xml version="1.0" encoding="utf-8"?><Estoque Versao="1.0"><Mensagem><Estabelecimento><Ie>9012345678</Ie><DataReferenciaInicial>$(date +%Y-%m-01)</DataReferenciaInicial><Produtos><Produto><Codigo>P1</Codigo><Quantidade>120</Quantidade></Produto></Produtos></Estabelecimento></Mensagem></Estoque>
 XML
+# Estado do ECF que o substituto do driver lê (o ECF só é usado com empresa.ecf_marca preenchida).
+printf 'porta=COM1\nligada=S\nformas=DINHEIRO;CARTAO CREDITO\n' > "$PASTA/ecf.txt"
 mysql "$BANCO" <<SQL
 INSERT INTO empresa (nromaquina, nome, fantasia, cnpj, ie, endereco, numero, bairro, cidade, codmunicipio, estado, cep, fone,
   optante, porta, nfce, serienfce, numnfce, serienfceaux, numnfceaux, certificado, certificadoaux)
@@ -48,6 +50,7 @@ INSERT INTO nfce (idnfce, nromaquina, idudata, identrega, data, valor, informaco
 UPDATE venda SET idnfce = idudata; UPDATE entrega SET idnfce = 3;
 INSERT INTO troca_cnpj (nromaquina, data, cnpj, serie, numnfce, feito, arquivo, caminho) VALUES
   (1, NOW() - INTERVAL 30 DAY, '11222333000181', 1, 1, 'S', 'Declaracao do contador: troca de CNPJ concluida.', 'C:\\\\taltatix\\\\declaracao.txt');
+UPDATE empresa SET ecf_porta = 'COM1';
 INSERT INTO ecfimprimir (arquivo, datamovimentoreducaoz) VALUES ('$PASTA/reducaoz/RZ-$ONTEM.xml', '$(date -d yesterday +%d/%m/%Y)');
 INSERT INTO estoquemensal (arquivo, mes, ano) VALUES ('$PASTA/estoquemensal/EM-$(date +%m%Y).xml', $(date +%-m), $(date +%Y));
 SQL
