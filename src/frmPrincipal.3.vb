@@ -113,7 +113,7 @@ Partial Public Class frmPrincipal
             Dim nomeXml As String
             ' There is one work file per id, for example "rec-15.xml" under \reducaoz\Recibo in
             ' the application folder. It is deleted first so the signer only sees this request.
-            nomeXml = funcoes.DiretorioAplicativo() & "\reducaoz\Recibo\" & "rec" & "-" & IdECFImprimir & ".xml"
+            nomeXml = BLL.funcoes.DiretorioAplicativo() & "\reducaoz\Recibo\" & "rec" & "-" & IdECFImprimir & ".xml"
 
             ' The web service certificate is refreshed from the signer's certificate before every
             ' call.
@@ -175,7 +175,7 @@ Partial Public Class frmPrincipal
             Dim xml = New XmlDocument
             Dim Xrecbx = New RespostaBlocoX
             Dim nomeXml As String
-            nomeXml = funcoes.DiretorioAplicativo() & "\reducaoz\Recibo\" & "rep" & "-" & IdECFImprimir & ".xml"
+            nomeXml = BLL.funcoes.DiretorioAplicativo() & "\reducaoz\Recibo\" & "rep" & "-" & IdECFImprimir & ".xml"
 
             ModuleNFCe.WSNFCe.certificado = ModuleNFCe.assinar.ocertificadoGlobal
             If (File.Exists(nomeXml)) Then

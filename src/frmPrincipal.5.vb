@@ -105,7 +105,7 @@ Partial Public Class frmPrincipal
 
                                     If Not houveExceptionRetorno Then
 
-                                        retornoDocument.Save(utilitarios.funcoes.DiretorioAplicativo & "\nfce\envio\recibo\" & "retEnv-" & nfce.idNfce.ToString & "-" & funcoes.completa(nfce.serieNfce, "0"c, 3, "L") & "-" & nfce.numNfce & IIf(nfce.emissaoAux.Equals("S"), "-AUX", "") & ".XML")
+                                        retornoDocument.Save(utilitarios.funcoes.DiretorioAplicativo & "\nfce\envio\recibo\" & "retEnv-" & nfce.idNfce.ToString & "-" & BLL.funcoes.completa(nfce.serieNfce, "0"c, 3, "L") & "-" & nfce.numNfce & IIf(nfce.emissaoAux.Equals("S"), "-AUX", "") & ".XML")
 
                                         If indSinc = 0 Then
                                             log("leitura retorno xml")

@@ -311,8 +311,8 @@ Partial Public Class frmPrincipal
                                 ' keep only their rightmost digits.
                                 txtxml = "<?xml version=""1.0"" encoding=""UTF-8"" ?>" &
                         " <inutNFe xmlns=""http://www.portalfiscal.inf.br/nfe"" versao=""4.00"">" &
-                        " <infInut Id=""ID" & CODUF(empresaGlobal.estado) & Format(Now, "yy") & IIf(cnpjInutilizacaoSelecionado = empresaGlobal.cnpj, empresaGlobal.cnpj, lojaglobal.CNPJAUX) & "65" & Right(New String("0", 3) & IIf(cnpjInutilizacaoSelecionado = empresaGlobal.cnpj, empresaGlobal.serieNFCe, empresaGlobal.serieNFCeAux), 3) &
-                        Right(New String("0", 9) & inut.nroInicio, 9) & Right(New String("0", 9) & inut.nroFinal, 9) & """>" & "<tpAmb>" & configGlobal.tpAmbNFCe & "</tpAmb>" &
+                        " <infInut Id=""ID" & CODUF(empresaGlobal.estado) & Format(Now, "yy") & IIf(cnpjInutilizacaoSelecionado = empresaGlobal.cnpj, empresaGlobal.cnpj, lojaglobal.CNPJAUX) & "65" & Microsoft.VisualBasic.Right(New String("0", 3) & IIf(cnpjInutilizacaoSelecionado = empresaGlobal.cnpj, empresaGlobal.serieNFCe, empresaGlobal.serieNFCeAux), 3) &
+                        Microsoft.VisualBasic.Right(New String("0", 9) & inut.nroInicio, 9) & Microsoft.VisualBasic.Right(New String("0", 9) & inut.nroFinal, 9) & """>" & "<tpAmb>" & configGlobal.tpAmbNFCe & "</tpAmb>" &
                         "<xServ>INUTILIZAR</xServ><cUF>" & CODUF(empresaGlobal.estado) & "</cUF>" & "<ano>" &
                         Format(Now(), "yy") & "</ano> " & "<CNPJ>" & IIf(cnpjInutilizacaoSelecionado = empresaGlobal.cnpj, empresaGlobal.cnpj, lojaglobal.CNPJAUX) & "</CNPJ>" &
                         "<mod>65</mod>" & "<serie>" & IIf(cnpjInutilizacaoSelecionado = empresaGlobal.cnpj, empresaGlobal.serieNFCe, empresaGlobal.serieNFCeAux) & "</serie>" & "<nNFIni>" & inut.nroInicio & "</nNFIni>" & "<nNFFin>" & inut.nroFinal & "</nNFFin>" & "<xJust>I" & inut.justificativa & "</xJust>" & "</infInut>" & "</inutNFe>"

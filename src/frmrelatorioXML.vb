@@ -281,7 +281,7 @@ Public Class frmrelatorioXML
                         item.numNfce = nfce.PegarNumnfce(item.serieNfce)
                         ' nIncrem is the current year times the invoice number, passed to
                         ' funcoes.completa with "0" as fill, length 8 and "L".
-                        nIncrem = funcoes.completa((Now.Year * item.numNfce), "0"c, 8, "L")
+                        nIncrem = BLL.funcoes.completa((Now.Year * item.numNfce), "0"c, 8, "L")
 
                         ' The emission type argument is 9 when emContingencia is "S" and 1
                         ' otherwise.
