@@ -30,6 +30,7 @@ Namespace NFe
         Public Property tpAmbNfce As Integer = 2
         Public Property docNfce As String = ""
         Public Property tipopgto As String = ""
+        Public Property xmlEnviado As String = "N"
         Public Property venda As Object
         Public Property empresa As empresaType
     End Class

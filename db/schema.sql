@@ -179,7 +179,8 @@ CREATE TABLE nfce (
   emcontingencia CHAR(1) NOT NULL DEFAULT 'N',
   tpambnfce INT NOT NULL DEFAULT 2,
   docnfce VARCHAR(14) NOT NULL DEFAULT '',
-  tipopgto CHAR(1) NOT NULL DEFAULT ''
+  tipopgto CHAR(1) NOT NULL DEFAULT '',
+  xmlenviado CHAR(1) NOT NULL DEFAULT 'N'
 );
 
 CREATE TABLE nfce_inutilizacao (
