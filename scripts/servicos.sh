@@ -6,7 +6,7 @@ export MONO_IOMAP=all
 
 instalar_pacotes() {
   local falta=""
-  for p in mono-complete xvfb xauth mariadb-server cups printer-driver-cups-pdf fonts-dejavu-core openssl; do
+  for p in mono-complete xvfb xauth mariadb-server cups printer-driver-cups-pdf poppler-utils fonts-dejavu-core openssl; do
     dpkg -s "$p" >/dev/null 2>&1 || falta="$falta $p"
   done
   if [ -n "$falta" ]; then
@@ -38,6 +38,13 @@ iniciar_tela() {
     pgrep -f "Xvfb :77" >/dev/null || (Xvfb :77 -screen 0 1280x1024x24 >/dev/null 2>&1 &)
     sleep 1
   fi
+}
+
+# CUPS com a impressora virtual "PDF" (cups-pdf): cada impressão vira um PDF em $HOME/PDF.
+iniciar_impressora() {
+  pgrep -x cupsd >/dev/null || cupsd
+  for _ in $(seq 30); do lpstat -r 2>/dev/null | grep -q "is running" && break; sleep 0.5; done
+  lpstat -p PDF >/dev/null 2>&1 || lpadmin -p PDF -v cups-pdf:/ -E -P /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd 2>/dev/null
 }
 
 compilar() {

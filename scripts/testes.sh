@@ -5,6 +5,7 @@ source "$(dirname "$0")/servicos.sh"
 instalar_pacotes
 iniciar_banco taltatix_testes || true
 iniciar_tela
+iniciar_impressora
 compilar
 cd "$RAIZ/tests/bin/Debug/net48"
 LANG=pt_BR.UTF-8 mono "$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" tests.dll -parallel none -noshadow | tee /tmp/xunit.out
