@@ -61,7 +61,7 @@ Public Class DanfeTests
         Dim cancelamento = ""
         For i = 1 To 60
             Threading.Thread.Sleep(500)
-            cancelamento = IO.Directory.GetFiles(pasta).Except(antes).Select(Function(a) texto(a)).FirstOrDefault(Function(t) t.Contains(CHAVE))
+            cancelamento = If(IO.Directory.Exists(pasta), IO.Directory.GetFiles(pasta).Except(antes).Select(Function(a) texto(a)).FirstOrDefault(Function(t) t.Contains(CHAVE)), Nothing)
             If cancelamento IsNot Nothing Then Exit For
         Next
         For Each esperado In {"CANCELADA", "Protocolo de cancelamento: 141260000000099", "Motivo: Cliente desistiu da entrega", "1 PAO FRANCES KG", CHAVE}
