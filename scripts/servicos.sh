@@ -6,7 +6,7 @@ export MONO_IOMAP=all
 
 instalar_pacotes() {
   local falta=""
-  for p in mono-complete xvfb xauth mariadb-server cups printer-driver-cups-pdf poppler-utils fonts-dejavu-core openssl; do
+  for p in mono-complete xvfb xauth mariadb-server cups printer-driver-cups-pdf poppler-utils fonts-dejavu-core openssl xdg-utils; do
     dpkg -s "$p" >/dev/null 2>&1 || falta="$falta $p"
   done
   if [ -n "$falta" ]; then
@@ -62,4 +62,13 @@ preparar_pastas() {
            "$p/nfce/inutilizacao" "$p/nfce/PDF" "$p/C:/taltatix"
   ln -sfn nfce "$p/NFCE"; ln -sfn cancelamento "$p/nfce/CANCELAMENTO"; ln -sfn inutilizacao "$p/nfce/INUTILIZACAO"
   ln -sfn C: "$p/c:"
+}
+
+# Substitutos da SEFAZ (127.0.0.1:8090) e do SMTP (127.0.0.1:2525, mensagens em stubs/smtp/caixa),
+# a impressora PDF do CUPS e o certificado de teste.
+iniciar_substitutos() {
+  pgrep -f "sefaz.exe 8090" >/dev/null || (mono "$RAIZ/stubs/sefaz/bin/Debug/net48/sefaz.exe" 8090 "$RAIZ/stubs/sefaz/estado.xml" >/tmp/sefaz.log 2>&1 &)
+  pgrep -f "smtp.exe 2525" >/dev/null || (mono "$RAIZ/stubs/smtp/bin/Debug/net48/smtp.exe" 2525 "$RAIZ/stubs/smtp/caixa" >/tmp/smtp.log 2>&1 &)
+  iniciar_impressora
+  bash "$RAIZ/scripts/certificado.sh"
 }

@@ -17,6 +17,7 @@ Namespace My
             assinar = New AssinaturaDigital()
             assinar.SelecionarCertificado(empresaGlobal)
             WSNFCe = New WebServicesNFCe()
+            BLL.ResolvedorFontes.Instalar()
             Me.MainForm = Global.NFCeTaltatix.frmPrincipal
         End Sub
     End Class
