@@ -68,10 +68,11 @@ Partial Public Class NFCeBLL
     End Function
 
     ''' <summary>
-    ''' Notas da máquina com impressão requisitada (impresso 'R').
+    ''' Notas da máquina com impressão requisitada (impresso 'R'), já autorizadas ou emitidas em
+    ''' contingência.
     ''' </summary>
     Public Function selecionarReqImpressao(empresa As empresaType) As List(Of NFCeType)
-        Return notas("nromaquina = @maq AND impresso = 'R'", "@maq", empresa.nromaquina)
+        Return notas("nromaquina = @maq AND impresso = 'R' AND (protocolo <> '' OR emcontingencia = 'S')", "@maq", empresa.nromaquina)
     End Function
 
     ''' <summary>
