@@ -9,6 +9,11 @@ Namespace My
     ''' </summary>
     Partial Friend Class MyApplication
         Protected Overrides Sub OnCreateMainForm()
+            CarregarGlobais()
+            Me.MainForm = Global.NFCeTaltatix.frmPrincipal
+        End Sub
+
+        Friend Shared Sub CarregarGlobais()
             empresaGlobal = New BLL.empresaBLL().selecionaempresa(CInt(ConfigurationManager.AppSettings("nromaquina")))
             ecfGlobal = empresaGlobal.ecf
             configGlobal = New BLL.ConfigBLL().retornaConfig()
@@ -18,7 +23,6 @@ Namespace My
             assinar.SelecionarCertificado(empresaGlobal)
             WSNFCe = New WebServicesNFCe()
             BLL.ResolvedorFontes.Instalar()
-            Me.MainForm = Global.NFCeTaltatix.frmPrincipal
         End Sub
     End Class
 End Namespace
