@@ -1,13 +1,14 @@
 ''' <summary>
 ''' Recria o banco de testes a partir de db/schema.sql e do substituto do PDV (stubs/seed.sh),
-''' com os arquivos do programa na pasta dos testes.
+''' com os arquivos e as pastas do programa na pasta dos testes.
 ''' </summary>
 Public Module Banco
     Public ReadOnly Raiz As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", ".."))
 
     Public Sub Recriar()
         Shell("mysql -e 'DROP DATABASE IF EXISTS taltatix_testes; CREATE DATABASE taltatix_testes CHARACTER SET utf8mb4' && " &
-              "mysql taltatix_testes < db/schema.sql && bash stubs/seed.sh taltatix_testes " & utilitarios.funcoes.DiretorioAplicativo())
+              "mysql taltatix_testes < db/schema.sql && bash stubs/seed.sh taltatix_testes " & utilitarios.funcoes.DiretorioAplicativo() &
+              " && source scripts/servicos.sh && preparar_pastas " & utilitarios.funcoes.DiretorioAplicativo())
     End Sub
 
     ''' <summary>

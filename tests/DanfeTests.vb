@@ -11,7 +11,6 @@ Public Class DanfeTests
     Public Sub New()
         Banco.Recriar()
         ResolvedorFontes.Instalar()
-        IO.Directory.CreateDirectory(BLL.funcoes.DiretorioAplicativo() & "/NFCE/PDF")
         empresa = New empresaBLL().selecionaempresa(1)
         config = New ConfigBLL().retornaConfig()
     End Sub

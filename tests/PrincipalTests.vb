@@ -20,7 +20,6 @@ Public Class PrincipalTests
         proximoNumero += 10
         GetType(frmPrincipal).Assembly.GetType("NFCeTaltatix.My.MyApplication").GetMethod("CarregarGlobais", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
         form = New frmPrincipal
-        Banco.Shell("source scripts/servicos.sh && preparar_pastas " & pasta)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
