@@ -245,7 +245,7 @@ Partial Public Class NFCeBLL
     Public Function ConsultaNFceApi(nfce As NFCeType, gravar As Boolean) As Boolean
         Dim existente = notas("numnfce = @num AND serienfce = @serie", "@num", nfce.numNfce, "@serie", nfce.serieNfce).FirstOrDefault()
         If Not gravar Then Return existente IsNot Nothing
-        Dim parametros = {"@num", nfce.numNfce, "@serie", nfce.serieNfce, "@chave", nfce.chave, "@prot", nfce.protocolo, "@recibo", nfce.recibo,
+        Dim parametros As Object() = {"@num", nfce.numNfce, "@serie", nfce.serieNfce, "@chave", nfce.chave, "@prot", nfce.protocolo, "@recibo", nfce.recibo,
                           "@data", nfce.data, "@valor", CDec(nfce.venda), "@maq", empresa.nromaquina}
         If existente Is Nothing Then
             Return Executar("INSERT INTO nfce (nromaquina, numnfce, serienfce, chave, protocolo, recibo, data, valor, statusenvio, informacoes) " &
