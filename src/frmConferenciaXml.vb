@@ -326,7 +326,7 @@ Public Class frmConferenciaXml
 
                                 If n.chave = IdCancelados Then
                                     If CDec(n.venda.valor) <> Convert.ToDouble(valor, CultureInfo.InvariantCulture) Then
-                                        dgvNfceAusenteBD.Rows.Add(Xml.GetElementsByTagName("nNF").Item(0).InnerText, Xml.GetElementsByTagName("serie").Item(0).InnerText, IdCancelados, "Valores não conferem Valor XMl:" & FormatNumber(valor, 2) & " Valor BD:" & FormatNumber(n.venda.valor, 2))
+                                        dgvNfceAusenteBD.Rows.Add(Xml.GetElementsByTagName("nNF").Item(0).InnerText, Xml.GetElementsByTagName("serie").Item(0).InnerText, IdCancelados, "Valores não conferem Valor XMl:" & FormatNumber(Convert.ToDouble(valor, CultureInfo.InvariantCulture), 2) & " Valor BD:" & FormatNumber(n.venda.valor, 2))
                                     End If
 
                                 End If
