@@ -106,6 +106,7 @@ Public Class NFeTests
         Assert.Equal("Emitida em contingência, aguardando envio", nota.informacoes)
         Assert.Equal({"S", "", "1", "1", "9"}, {nota.emContingencia, nota.protocolo, nota.numNfce.ToString, nota.serieNfce.ToString, Mid(nota.chave, 35, 1)})
         Assert.Equal(Mid(nota.chave, 44, 1), form.calculaDV(nota.chave).ToString)
+        Assert.Equal(nota.chave, New frmConferenciaXml(frmConferenciaXml.layout.gerarChave).gerarChave(nota.numNfce, nota.data, "1"))
         Dim doc As New XmlDocument With {.PreserveWhitespace = True}
         doc.Load(nota.arquivo)
         Assert.Equal({"infNFe", "infNFeSupl", "Signature"}, doc.DocumentElement.ChildNodes.Cast(Of XmlNode).Select(Function(n) n.LocalName))

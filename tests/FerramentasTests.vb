@@ -1,0 +1,246 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+
+''' <summary>
+''' As janelas de ferramentas pelo próprio código: configuração e lojas auxiliares, exportação,
+''' conferência, relatório de xmls e troca de CNPJ. As mensagens que elas mostram são lidas e
+''' fechadas por um timer da própria tela (as caixas de entrada recebem as respostas dadas).
+''' </summary>
+Public Class FerramentasTests
+    Implements IClassFixture(Of SefazSubstituta)
+    Private ReadOnly modulo As Type = GetType(frmPrincipal).Assembly.GetType("NFCeTaltatix.ModuleNFCe")
+    Private ReadOnly empresa As empresaType
+    Private ReadOnly pasta As String = Path.Combine(Path.GetTempPath(), "ferramentas-" & Guid.NewGuid().ToString())
+    Private ReadOnly hoje As String = Now.ToString("dd/MM/yyyy")
+
+    Public Sub New(sefaz As SefazSubstituta)
+        Banco.Recriar()
+        BLL.ResolvedorFontes.Instalar()
+        Directory.CreateDirectory(pasta)
+        empresa = New empresaBLL().selecionaempresa(1)
+        Dim ws = Activator.CreateInstance(GetType(frmPrincipal).Assembly.GetType("NFCeTaltatix.WebServicesNFCe"))
+        ws.certificado = sefaz.Assinatura.ocertificadoGlobal
+        Dim globais As New Dictionary(Of String, Object) From {{"empresaGlobal", empresa}, {"configGlobal", New ConfigBLL().retornaConfig()},
+            {"lojaglobal", New lojaBLL().selecionaLoja()}, {"assinar", sefaz.Assinatura}, {"WSNFCe", ws}}
+        For Each g In globais
+            modulo.GetField(g.Key).SetValue(Nothing, g.Value)
+        Next
+    End Sub
+
+    ''' <summary>Roda o manipulador (privado) da tela e devolve o texto das mensagens que ele mostrou.</summary>
+    Private Function Clicar(tela As Object, metodo As String, Optional respostas As String() = Nothing, Optional args As Object() = Nothing) As List(Of String)
+        Dim vistas As New List(Of String), fila As New Queue(Of String)(If(respostas, {}))
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible AndAlso x IsNot tela).ToList()
+                                       Dim texto = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                                       Dim caixa = Todos(f).OfType(Of TextBox).FirstOrDefault()
+                                       vistas.Add(If(texto IsNot Nothing, CStr(texto.GetValue(f)), Todos(f).OfType(Of Label).First().Text))
+                                       If texto Is Nothing AndAlso caixa IsNot Nothing AndAlso fila.Count > 0 Then
+                                           caixa.Text = fila.Dequeue()
+                                           Todos(f).OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
+                                       Else
+                                           f.Close()
+                                       End If
+                                   Next
+                               End Sub
+        timer.Start()
+        Try
+            tela.GetType().GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(tela, If(args, {Nothing, EventArgs.Empty}))
+        Catch ex As TargetInvocationException
+            Throw ex.InnerException
+        Finally
+            timer.Stop()
+        End Try
+        Return vistas
+    End Function
+
+    Private Shared Function Todos(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Todos(x)))
+    End Function
+
+    Private Shared Function Campo(tela As Object, nome As String) As Object
+        Return tela.GetType().GetProperty(nome, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(tela)
+    End Function
+
+    Private Shared Function Chave(numero As Integer) As String
+        Return "4126121122233300018165001" & numero.ToString("D9") & "1000000000"
+    End Function
+
+    ''' <summary>Um nfeProc como a SEFAZ devolve, com um item por par CST/valor.</summary>
+    Private Function NotaXml(chave As String, numero As Integer, valor As String, ParamArray itens As String()) As String
+        Dim det = String.Join("", itens.Select(Function(it, i) $"<det nItem=""{i + 1}""><prod><cProd>{i + 1}</cProd><qCom>1.0000</qCom><vUnCom>{it.Split(":"c)(1)}</vUnCom><vProd>{it.Split(":"c)(1)}</vProd></prod>" &
+                                                  $"<imposto><ICMS><ICMS00><CST>{it.Split(":"c)(0)}</CST></ICMS00></ICMS><PIS><PISNT><CST>07</CST></PISNT></PIS><COFINS><COFINSNT><CST>07</CST></COFINSNT></COFINS></imposto></det>"))
+        Return $"<nfeProc versao=""4.00"" xmlns=""http://www.portalfiscal.inf.br/nfe""><NFe><infNFe versao=""4.00"" Id=""NFe{chave}""><ide><mod>65</mod><serie>1</serie><nNF>{numero}</nNF>" &
+               $"<dhEmi>{Today:yyyy-MM-dd}T08:00:00-03:00</dhEmi></ide>{det}<total><ICMSTot><vNF>{valor}</vNF></ICMSTot></total><pag><detPag><tPag>01</tPag><vPag>{valor}</vPag></detPag></pag></infNFe></NFe>" &
+               $"<protNFe versao=""4.00""><infProt><cStat>100</cStat><nProt>24126000000{numero:D4}</nProt></infProt></protNFe></nfeProc>"
+    End Function
+
+    <Fact>
+    Public Sub ConfiguracaoMostraOsValoresERecusaContingenciaEmSPAntesDaSenhaEASenha()
+        Dim tela As New frmConfiguracao
+        Clicar(tela, "frmConfiguracao_Load")
+        Assert.Equal({"1", "1", "000001", "Homologação", "Normal"}, {Campo(tela, "txtSerie").Text, Campo(tela, "txtNroNFce").Text, Campo(tela, "txtIdToken").Text,
+                                                                   Campo(tela, "cmbAmbiente").Text, Campo(tela, "cmbEmissao").Text})
+        Campo(tela, "cmbEmissao").Text = "Contingência"
+        empresa.estado = "SP"
+        Assert.Equal({"UF não permitida emissão em Contingência!"}, Clicar(tela, "BtnSalvar_Click", {"123"}))
+        empresa.estado = "PR"
+        Assert.Equal({"Senha Super Restrita", "Senha inválida"}, Clicar(tela, "BtnSalvar_Click", {"123"}))
+        Assert.Equal("N 0", Banco.Sql("SELECT emcontingencia, (SELECT COUNT(*) FROM log_contingencia) FROM empresa").Replace(vbTab, " "))
+    End Sub
+
+    <Fact>
+    Public Sub CadastroDeLojaMostraALoja2EGravaALoja3SemPontuacao()
+        Assert.Equal("11444777000161", Campo(New frmCadLoja(2), "TxtCnpj").Text)
+        Dim tela As New frmCadLoja(3)
+        Assert.Equal("", Campo(tela, "TxtCnpj").Text)
+        Campo(tela, "txtNomeFantasia").Text = "PAO QUENTE AGUA VERDE"
+        Campo(tela, "TxtCnpj").Text = "11.444.777/0002-42"
+        Campo(tela, "txtCep").Text = "80240-000"
+        Assert.Equal({"Loja salva com sucesso."}, Clicar(tela, "btnGravar_Click"))
+        Assert.Equal("PAO QUENTE AGUA VERDE 11444777000242 80240000 11444777000161",
+                     Banco.Sql("SELECT nomeaux3, cnpjaux3, cepaux3, cnpjaux FROM loja").Replace(vbTab, " "))
+    End Sub
+
+    <Fact>
+    Public Sub ExportaPorDiaEPorMesDoCnpjComCanceladasAparteEZipAoLado()
+        Banco.Sql("UPDATE nfce SET numnfce = idnfce, serienfce = 1, protocolo = CONCAT('P', idnfce), chave = CONCAT('CHAVE', idnfce), xml = CONCAT('<nota', idnfce, '/>'); " &
+                  "UPDATE nfce SET statuscancelamento = 'S', xmlcancelado = '<canc/>' WHERE idnfce = 3")
+        Dim tela As New frmExportar
+        Clicar(tela, "frmExportar_Load")
+        Dim handle = tela.Handle
+        Dim argumento = New With {.path = pasta, .dataInicial = Today, .dataFinal = Today.AddSeconds(86399), .serie = "Todos"}
+        Dim exportar = Function() Clicar(tela, "BackgroundWorker1_DoWork", args:={Nothing, New System.ComponentModel.DoWorkEventArgs(argumento)})
+        Campo(tela, "separaporpasta").Checked = True
+        Assert.Equal({"Xmls exportados com sucesso", "Deseja encaminhar Xmls por email?"}, exportar())
+        Campo(tela, "separaporpasta").Checked = False
+        Campo(tela, "separaCnpj").Checked = True
+        Assert.StartsWith("Erro ao exportar arquivos.", exportar().Single())
+        Dim nome = $"xmls_{Today.Day}-{Today.Month}-{Today.Year}_{Today.Day}-{Today.Month}-{Today.Year}"
+        Dim dia = $"{nome}/1/{Today.Day}-{Today.Month}-{Today.Year}/", mes = $"{nome}/11222333000181/{Today.Month}-{Today.Year}/"
+        Assert.Equal({$"{dia}CHAVE1.xml", $"{dia}CHAVE2.xml", $"{dia}canceladas/CANC-CHAVE3.xml", $"{dia}canceladas/CHAVE3.xml",
+                      $"{mes}CHAVE1.xml", $"{mes}CHAVE2.xml", $"{mes}canceladas/CANC-CHAVE3.xml", $"{mes}canceladas/CHAVE3.xml"}.Prepend($"{nome}.zip"),
+                     Directory.GetFiles(pasta, "*", SearchOption.AllDirectories).Select(Function(f) f.Substring(pasta.Length + 1)).OrderBy(Function(f) f, StringComparer.Ordinal))
+        Using zip = IO.Compression.ZipFile.OpenRead(Path.Combine(pasta, nome & ".zip"))
+            Assert.Equal(4, zip.Entries.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ConferirListaOsNumerosAusentesComARespostaDaSefazECorrigirOsInutiliza()
+        Banco.Sql("UPDATE nfce SET numnfce = idnfce, serienfce = 1, statusenvio = IF(idnfce = 2, 'N', 'S'); UPDATE nfce SET numnfce = 5 WHERE idnfce = 3")
+        Directory.CreateDirectory(DiretorioAplicativo() & "/NFCE/INUTILIZACAO")
+        Dim tela As New frmConferenciaXml(frmConferenciaXml.layout.numeroAusente)
+        Clicar(tela, "frmConferenciaXml_Load")
+        Campo(tela, "txtDataInicial").Text = hoje
+        Campo(tela, "txtDataFinal").Text = hoje
+        Campo(tela, "cmbNroSerie").Text = "1"
+        Assert.Empty(Clicar(tela, "btnConferir_Click"))
+        Dim linhas = CType(Campo(tela, "dgvNfceFaltante"), DataGridView).Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).
+            Select(Function(r) String.Join(" ", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value))).ToList()
+        Dim rejeicao = "Rejeição: NF-e não consta na base de dados da SEFAZ"
+        Assert.Equal({$"2 False 2 {tela.gerarChave(2, Today, "1")} {rejeicao}", $"0 False 3 {tela.gerarChave(3, Today, "1")} {rejeicao}",
+                      $"0 False 4 {tela.gerarChave(4, Today, "1")} {rejeicao}"}, linhas)
+        Assert.Equal({"Inutilizações Completadas!"}, Clicar(tela, "btnCorrigir_Click"))
+        Assert.Equal("2 2,3 3,4 4", Banco.Sql("SELECT GROUP_CONCAT(CONCAT(nroinicio, ' ', nrofinal)) FROM nfce_inutilizacao WHERE protocolo <> ''"))
+    End Sub
+
+    <Fact>
+    Public Sub CorrigirWebApiGravaALinhaMarcadaComValorDataEProtocoloDigitados()
+        Banco.Sql("UPDATE nfce SET serienfce = 1")
+        Dim tela As New frmConferenciaXml(frmConferenciaXml.layout.numeroAusente)
+        Clicar(tela, "frmConferenciaXml_Load")
+        Campo(tela, "cmbNroSerie").Text = "1"
+        Dim grade = CType(Campo(tela, "dgvNfceFaltante"), DataGridView)
+        grade.Rows.Add(0, True, 7, "41261211222333000181650010000000071000141824", "x")
+        grade.Rows.Add(0, False, 8, "41261211222333000181650010000000081000162089", "x")
+        Assert.Equal({"Valor da Venda Nº 7 :", "Data da Venda Nº 7 :", "Protocolo Nº 7 :", "Foram corrigidos 1 Arquivos Nfce!"},
+                     Clicar(tela, "Button3_Click", {"12,34", hoje, "241260000000444"}))
+        Assert.Equal($"41261211222333000181650010000000071000141824 241260000000444 {Today:yyyy-MM-dd} 00:00:00 12.34 S",
+                     Banco.Sql("SELECT chave, protocolo, data, valor, statusenvio FROM nfce WHERE numnfce = 7 AND serienfce = 1").Replace(vbTab, " "))
+        Assert.Equal("0", Banco.Sql("SELECT COUNT(*) FROM nfce WHERE numnfce = 8"))
+    End Sub
+
+    <Fact>
+    Public Sub ContadorConfereAPastaComOBancoEListaAsDiferencas()
+        Banco.Sql($"UPDATE nfce SET protocolo = 'P', numnfce = idnfce, serienfce = 1; UPDATE nfce SET chave = '{Chave(1)}' WHERE idnfce = 1; UPDATE nfce SET chave = '{Chave(2)}' WHERE idnfce = 2")
+        File.WriteAllText(Path.Combine(pasta, "a.xml"), NotaXml(Chave(1), 1, "20.50"))
+        File.WriteAllText(Path.Combine(pasta, "b.xml"), NotaXml(Chave(2), 2, "30.00"))
+        File.WriteAllText(Path.Combine(pasta, "c.xml"), NotaXml(Chave(99), 99, "5.00"))
+        File.WriteAllText(Path.Combine(pasta, "d.txt"), "")
+        Dim tela As New frmConferenciaXml(frmConferenciaXml.layout.Validador)
+        Clicar(tela, "frmConferenciaXml_Load")
+        Campo(tela, "txtCaminho").Text = pasta
+        Campo(tela, "txtDataInicioValidador").Text = hoje
+        Campo(tela, "txtDataFinalValidador").Text = hoje
+        Assert.Empty(Clicar(tela, "BtnValidar_Click"))
+        Assert.Equal({"4", "3", "1", "55,50", "3"}, {"lblQtdeArquivo", "lblvalidoArquivo", "lblInvalidoArquivo", "lblTotalArquivo", "lblQtdeArquivoBd"}.Select(Function(l) Campo(tela, l).Text))
+        Assert.Equal({"Arquivo Xml inválido", "Nota ausente no Banco Taltatix", "Valores não conferem Valor XMl:30,00 Valor BD:31,00"},
+                     CType(Campo(tela, "dgvNfceAusenteBD"), DataGridView).Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(3).Value)).OrderBy(Function(t) t))
+    End Sub
+
+    <Fact>
+    Public Sub RelatorioXmlGravaPdfComLinhasSomasPorCstETotalERegistraAsLinhas()
+        Banco.Sql($"UPDATE nfce SET chave = '{Chave(1)}', statusenvio = 'S' WHERE idnfce = 1")
+        File.WriteAllText(Path.Combine(pasta, Chave(1) & ".xml"), NotaXml(Chave(1), 1, "20.50", "00:15.00", "60:5.50"))
+        File.WriteAllText(Path.Combine(pasta, Chave(2) & ".xml"), NotaXml(Chave(2), 2, "31.00", "00:25.00", "40:6.00"))
+        Directory.CreateDirectory("C:/taltatix")
+        Dim tela As New frmrelatorioXML
+        Campo(tela, "txtCaminho").Text = pasta
+        ' Depois de gravar, o código abre o PDF com Process.Start; aqui não há visualizador de PDF.
+        Assert.Throws(Of System.ComponentModel.Win32Exception)(Sub() Clicar(tela, "btnGerar_Click"))
+        Dim texto = Banco.Shell("pdftotext -layout '" & Path.GetFullPath("C:/taltatix/Relatorio.PDF") & "' -")
+        Assert.Matches(Chave(1) & " +1 +1 +20.50 +1 +1 +S +N", texto)
+        Assert.Contains("CST0 - R$ 40,00 - Qtd: 2", texto)
+        Assert.Contains("CST60 - R$ 5,50 - Qtd: 1", texto)
+        Assert.Matches("TOTAL-+ +51,5", texto)
+        Assert.Equal("1 20.50 1 S,2 31.00 0", Banco.Sql("SELECT GROUP_CONCAT(CONCAT(coo, ' ', valor, ' ', idnfce, ' ', statusenvio) ORDER BY coo) FROM relatorio_nfce"))
+    End Sub
+
+    <Fact>
+    Public Sub CorrigirXmlVendasRegravaAVendaDaNotaEIncluiANotaQueFalta()
+        Banco.Sql($"UPDATE nfce SET chave = '{Chave(1)}' WHERE idnfce = 1; UPDATE venda SET valor = 0 WHERE idudata = 1")
+        File.WriteAllText(Path.Combine(pasta, "a.xml"), NotaXml(Chave(1), 1, "20.50", "00:15.00", "60:5.50"))
+        File.WriteAllText(Path.Combine(pasta, "b.xml"), NotaXml(Chave(9), 9, "7.00", "40:7.00"))
+        Dim tela As New frmrelatorioXML
+        Campo(tela, "txtCaminho").Text = pasta
+        Campo(tela, "chkInsereXML").Checked = True
+        Clicar(tela, "backXML_DoWork", args:={Campo(tela, "backXML"), New System.ComponentModel.DoWorkEventArgs(Nothing)})
+        Assert.Equal("20.50 1:15.00,2:5.50 01:20.50", Banco.Sql("SELECT v.valor, (SELECT GROUP_CONCAT(CONCAT(codigo, ':', valor)) FROM venda_item WHERE idudata = 1), " &
+                                                           "(SELECT GROUP_CONCAT(CONCAT(nome, ':', valor)) FROM venda_pgto WHERE idudata = 1) FROM venda v WHERE v.idudata = 1").Replace(vbTab, " "))
+        Assert.Equal("9 7.00 S 7.00", Banco.Sql("SELECT n.numnfce, n.valor, n.statusenvio, v.valor FROM nfce n JOIN venda v ON v.idudata = n.idudata WHERE n.chave = '" & Chave(9) & "'").Replace(vbTab, " "))
+    End Sub
+
+    <Fact>
+    Public Sub CorrigirEmContingenciaDaChaveANotaSemChaveComONumeroSeguinte()
+        Banco.Sql("UPDATE nfce SET emcontingencia = 'S', serienfce = 1 WHERE idnfce = 2; UPDATE empresa SET numnfce = 8")
+        Dim tela As New frmrelatorioXML
+        Campo(tela, "chkemContingencia").Checked = True
+        Clicar(tela, "backXML_DoWork", args:={Campo(tela, "backXML"), New System.ComponentModel.DoWorkEventArgs(Nothing)})
+        Dim nota = New NFCeBLL(empresa).selecionar(filtroId.nfcId, 2)
+        Assert.Equal({"8", "000000008", "9"}, {nota.numNfce.ToString, Mid(nota.chave, 26, 9), Mid(nota.chave, 35, 1)})
+        Assert.Equal(Right(nota.chave, 1), New frmConferenciaXml(frmConferenciaXml.layout.gerarChave).calculaDV(nota.chave).ToString)
+        Assert.Equal("9", Banco.Sql("SELECT numnfce FROM empresa"))
+    End Sub
+
+    <Fact>
+    Public Sub TrocaDeCnpjRecusaCamposFaltandoEGravaSerieNumeroEDocumento()
+        Banco.Sql("INSERT INTO troca_cnpj (nromaquina, data, cnpj, feito) VALUES (1, NOW(), '11222333000181', 'N')")
+        Dim documento = Path.Combine(pasta, "declaracao.txt")
+        File.WriteAllText(documento, "Novo CNPJ")
+        Dim tela As New FrmTrocaCNPJ(empresa)
+        Campo(tela, "txtSerie").Text = "3"
+        Assert.Equal({"Favor preencher os campos corretamente e Anexar o arquivo!"}, Clicar(tela, "btnPesquisar_Click"))
+        Campo(tela, "txtNumero").Text = "1"
+        Campo(tela, "lblArquivo").Text = documento
+        Assert.Empty(Clicar(tela, "btnPesquisar_Click"))
+        Assert.True(FrmTrocaCNPJ.Feito)
+        Assert.Equal("3 1 S Novo CNPJ 3 1", Banco.Sql("SELECT t.serie, t.numnfce, t.feito, t.arquivo, e.serienfce, e.numnfce FROM troca_cnpj t, empresa e WHERE t.id = 2").Replace(vbTab, " "))
+        Dim anexos As New FrmAnexos
+        Clicar(anexos, "FrmAnexos_Load")
+        Assert.Equal({"1 1 S", "3 1 S"}, CType(Campo(anexos, "DgvAnexos"), DataGridView).Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).
+                     Select(Function(r) $"{r.Cells(1).Value} {r.Cells(2).Value} {r.Cells(4).Value}"))
+    End Sub
+End Class
