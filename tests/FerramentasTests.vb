@@ -5,7 +5,7 @@ Imports System.Windows.Forms
 ''' <summary>
 ''' As janelas de ferramentas pelo próprio código: configuração e lojas auxiliares, exportação,
 ''' conferência, relatório de xmls e troca de CNPJ. As mensagens que elas mostram são lidas e
-''' fechadas por um timer da própria tela (as caixas de entrada recebem as respostas dadas).
+''' fechadas por um timer do teste (as caixas de entrada recebem as respostas dadas e OK).
 ''' </summary>
 Public Class FerramentasTests
     Implements IClassFixture(Of SefazSubstituta)
