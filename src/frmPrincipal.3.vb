@@ -266,11 +266,10 @@ Partial Public Class frmPrincipal
 
             Dim zipArquivo As String = ""
             ' The last three characters of the path are replaced. For example, "C:\rz\a.xml"
-            ' becomes "C:\rz\a.ZIP". Windows paths ignore case, so this finds the ".zip" written
-            ' by AssinarArquivoPafEcfReducaoZ.
-            If My.Computer.FileSystem.FileExists(Mid(XEcfImprimir.Arquivo, 1, XEcfImprimir.Arquivo.Length - 3) & "ZIP") Then
+            ' becomes "C:\rz\a.zip", the ".zip" written by AssinarArquivoPafEcfReducaoZ.
+            If My.Computer.FileSystem.FileExists(Mid(XEcfImprimir.Arquivo, 1, XEcfImprimir.Arquivo.Length - 3) & "zip") Then
 
-                Using streamReader As FileStream = New FileStream(Mid(XEcfImprimir.Arquivo, 1, XEcfImprimir.Arquivo.Length - 3) & "ZIP", FileMode.Open)
+                Using streamReader As FileStream = New FileStream(Mid(XEcfImprimir.Arquivo, 1, XEcfImprimir.Arquivo.Length - 3) & "zip", FileMode.Open)
                     Dim binaryReader As BinaryReader = New BinaryReader(streamReader)
                     ' The whole zip is read into memory and sent as base64. If no zip exists, the
                     ' empty string is sent.
@@ -341,9 +340,9 @@ Partial Public Class frmPrincipal
             ModuleNFCe.WSNFCe.certificado = ModuleNFCe.assinar.ocertificadoGlobal
 
             Dim zipArquivo As String = ""
-            If My.Computer.FileSystem.FileExists(Mid(XEstoqueMensal.Arquivo, 1, XEstoqueMensal.Arquivo.Length - 3) & "ZIP") Then
+            If My.Computer.FileSystem.FileExists(Mid(XEstoqueMensal.Arquivo, 1, XEstoqueMensal.Arquivo.Length - 3) & "zip") Then
 
-                Using streamReader As FileStream = New FileStream(Mid(XEstoqueMensal.Arquivo, 1, XEstoqueMensal.Arquivo.Length - 3) & "ZIP", FileMode.Open)
+                Using streamReader As FileStream = New FileStream(Mid(XEstoqueMensal.Arquivo, 1, XEstoqueMensal.Arquivo.Length - 3) & "zip", FileMode.Open)
                     Dim binaryReader As BinaryReader = New BinaryReader(streamReader)
                     zipArquivo = Convert.ToBase64String(binaryReader.ReadBytes(streamReader.Length))
                     streamReader.Close()
