@@ -226,9 +226,11 @@ Partial Public Class frmPrincipal
                 ' The grid scrolls to the last row after every add, so it ends up showing the
                 ' newest range.
                 dgvInutilizacoes.FirstDisplayedScrollingRowIndex = dgvInutilizacoes.Rows.GetLastRow(DataGridViewElementStates.None)
-                ' Desmarcando o DataGridView
-                dgvInutilizacoes.CurrentCell.Selected = False
-                dgvInutilizacoes.CurrentRow.Selected = False
+                ' Desmarcando o DataGridView (sem célula atual enquanto a aba não foi mostrada)
+                If dgvInutilizacoes.CurrentCell IsNot Nothing Then
+                    dgvInutilizacoes.CurrentCell.Selected = False
+                    dgvInutilizacoes.CurrentRow.Selected = False
+                End If
             Next
         Catch ex As Exception
             MsgBox("Erro ao carregar inutilizações. Detalhes: " & ex.Message, MsgBoxStyle.Critical)
