@@ -8,8 +8,9 @@ Imports System.Windows.Forms
 ''' guardado para a redução Z e o estoque mensal semeados (nenhum, "0", "1", "2") e no ambiente "2".
 ''' </summary>
 Public Class PafEcfTests
-    Implements IClassFixture(Of SefazSubstituta)
+    Implements IClassFixture(Of SefazSubstituta), IDisposable
     Private ReadOnly pasta As String = utilitarios.funcoes.DiretorioAplicativo()
+    Private form As frmPrincipal
 
     Public Sub New(sefaz As SefazSubstituta)
         Banco.Recriar()
@@ -27,8 +28,19 @@ Public Class PafEcfTests
         For i = 0 To globais.Length - 1 Step 2
             modulo.GetField(globais(i)).SetValue(Nothing, globais(i + 1))
         Next
-        Return New frmPrincipal
+        form = New frmPrincipal
+        Return form
     End Function
+
+    ''' <summary>
+    ''' Esconde o ícone da bandeja (e o balão de showMessage) enquanto a tela existe: sob o Mono o
+    ''' finalizador de um NotifyIcon visível derruba o fim do domínio dos testes.
+    ''' </summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If form Is Nothing Then Return
+        CType(GetType(frmPrincipal).GetField("_NotifyIcon1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form), NotifyIcon).Visible = False
+        form.Dispose()
+    End Sub
 
     ''' <summary>Roda um tick e devolve a grade PafECF como "tipo código descrição" por linha.</summary>
     Private Function Tick(form As frmPrincipal) As String()
@@ -43,7 +55,7 @@ Public Class PafEcfTests
 
     <Fact>
     Public Sub SemRespostaEnviaAssinadoEZipadoDepoisConsultaAteProcessadoEPara()
-        Dim form = Programa("1")
+        Programa("1")
         Assert.Equal({"Reduçao Z 0 Recebido", "Estoque 0 Recebido"}, Tick(form))
         Assert.Equal("1 0 0 1|0 1 0 1", Respostas())
         Dim rz = Directory.GetFiles(Path.Combine(pasta, "reducaoz"), "RZ-*.xml").Single()
@@ -70,7 +82,7 @@ Public Class PafEcfTests
 
     <Fact>
     Public Sub NoAmbiente2SoAssina()
-        Dim form = Programa("2")
+        Programa("2")
         Dim grade = Tick(form)
         Assert.Equal({"ReduçãoZ 1 Arquivo assinado.", "Estoque 1 Arquivo assinado."}, grade)
         Assert.Equal("1 0  0|0 1  0", Respostas())
