@@ -28,42 +28,6 @@ Public Class FerramentasTests
         Next
     End Sub
 
-    ''' <summary>Roda o manipulador (privado) da tela e devolve o texto das mensagens que ele mostrou.</summary>
-    Private Function Clicar(tela As Object, metodo As String, Optional respostas As String() = Nothing, Optional args As Object() = Nothing) As List(Of String)
-        Dim vistas As New List(Of String), fila As New Queue(Of String)(If(respostas, {}))
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick, Sub()
-                                   For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible AndAlso x IsNot tela).ToList()
-                                       Dim texto = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                                       Dim caixa = Todos(f).OfType(Of TextBox).FirstOrDefault()
-                                       vistas.Add(If(texto IsNot Nothing, CStr(texto.GetValue(f)), Todos(f).OfType(Of Label).First().Text))
-                                       If texto Is Nothing AndAlso caixa IsNot Nothing AndAlso fila.Count > 0 Then
-                                           caixa.Text = fila.Dequeue()
-                                           Todos(f).OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
-                                       Else
-                                           f.Close()
-                                       End If
-                                   Next
-                               End Sub
-        timer.Start()
-        Try
-            tela.GetType().GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(tela, If(args, {Nothing, EventArgs.Empty}))
-        Catch ex As TargetInvocationException
-            Throw ex.InnerException
-        Finally
-            timer.Stop()
-        End Try
-        Return vistas
-    End Function
-
-    Private Shared Function Todos(c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Todos(x)))
-    End Function
-
-    Private Shared Function Campo(tela As Object, nome As String) As Object
-        Return tela.GetType().GetProperty(nome, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(tela)
-    End Function
-
     Private Shared Function Chave(numero As Integer) As String
         Return "4126121122233300018165001" & numero.ToString("D9") & "1000000000"
     End Function

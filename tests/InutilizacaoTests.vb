@@ -16,7 +16,7 @@ Public Class InutilizacaoTests
         Using form As New frmPrincipal
             Dim cnpjs = CType(form.Controls.Find("cbxCnpj", True).Single(), ComboBox)
             cnpjs.Items.Add(empresa.cnpj)
-            cnpjs.SelectedIndex = 0
+            Assert.Empty(Telas.Clicar(cnpjs, "set_SelectedIndex", args:={0}))
             Dim grade = CType(form.Controls.Find("dgvInutilizacoes", True).Single(), DataGridView)
             Assert.Equal({"50 10049", "10050 20048"}, grade.Rows.Cast(Of DataGridViewRow).Select(Function(r) $"{r.Cells(1).Value} {r.Cells(2).Value}"))
         End Using

@@ -44,7 +44,7 @@ Public Class PafEcfTests
 
     ''' <summary>Roda um tick e devolve a grade PafECF como "tipo código descrição" por linha.</summary>
     Private Function Tick(form As frmPrincipal) As String()
-        GetType(frmPrincipal).GetMethod("TimerPafEcf_Tick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, {Nothing, EventArgs.Empty})
+        Assert.Empty(Telas.Clicar(form, "TimerPafEcf_Tick").Where(Function(m) m.StartsWith("Erro")))
         Dim grade = CType(form.Controls.Find("DataGridPafECF", True).Single(), DataGridView)
         Return grade.Rows.Cast(Of DataGridViewRow).Select(Function(r) $"{r.Cells(2).Value} {r.Cells(4).Value} {r.Cells(5).Value}").ToArray()
     End Function

@@ -29,13 +29,10 @@ Public Class PrincipalTests
         If contingencia IsNot Nothing Then contingencia.Abort()
     End Sub
 
-    Private Function Chamar(metodo As String, ParamArray args As Object()) As Object
-        Try
-            Return GetType(frmPrincipal).GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(form, args)
-        Catch ex As TargetInvocationException
-            Throw ex.InnerException
-        End Try
-    End Function
+    ''' <summary>Roda um método do form; uma mensagem que ele mostre falha o teste.</summary>
+    Private Sub Chamar(metodo As String, ParamArray args As Object())
+        Assert.Empty(Telas.Clicar(form, metodo, args:=args))
+    End Sub
 
     ''' <summary>Campo privado ou controle (Friend WithEvents) do form.</summary>
     Private Function Campo(nome As String) As Object
