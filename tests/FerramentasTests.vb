@@ -9,23 +9,14 @@ Imports System.Windows.Forms
 ''' </summary>
 Public Class FerramentasTests
     Implements IClassFixture(Of SefazSubstituta)
-    Private ReadOnly modulo As Type = GetType(frmPrincipal).Assembly.GetType("NFCeTaltatix.ModuleNFCe")
     Private ReadOnly empresa As empresaType
     Private ReadOnly pasta As String = Path.Combine(Path.GetTempPath(), "ferramentas-" & Guid.NewGuid().ToString())
     Private ReadOnly hoje As String = Now.ToString("dd/MM/yyyy")
 
     Public Sub New(sefaz As SefazSubstituta)
         Banco.Recriar()
-        BLL.ResolvedorFontes.Instalar()
         Directory.CreateDirectory(pasta)
-        empresa = New empresaBLL().selecionaempresa(1)
-        Dim ws = Activator.CreateInstance(GetType(frmPrincipal).Assembly.GetType("NFCeTaltatix.WebServicesNFCe"))
-        ws.certificado = sefaz.Assinatura.ocertificadoGlobal
-        Dim globais As New Dictionary(Of String, Object) From {{"empresaGlobal", empresa}, {"configGlobal", New ConfigBLL().retornaConfig()},
-            {"lojaglobal", New lojaBLL().selecionaLoja()}, {"assinar", sefaz.Assinatura}, {"WSNFCe", ws}}
-        For Each g In globais
-            modulo.GetField(g.Key).SetValue(Nothing, g.Value)
-        Next
+        empresa = Telas.CarregarGlobais()
     End Sub
 
     Private Shared Function Chave(numero As Integer) As String

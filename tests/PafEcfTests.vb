@@ -19,15 +19,7 @@ Public Class PafEcfTests
     ''' <summary>Carrega os globais como src/Application.vb e cria o frmPrincipal.</summary>
     Private Function Programa(tpAmb As String) As frmPrincipal
         Banco.Sql("UPDATE config SET tpambnfce = '" & tpAmb & "'")
-        Dim modulo = GetType(frmPrincipal).Assembly.GetType("NFCeTaltatix.ModuleNFCe")
-        Dim empresa = New empresaBLL().selecionaempresa(1)
-        Dim assinar As New AssinaturaDigital
-        Assert.True(assinar.SelecionarCertificado(empresa))
-        Dim globais = {"empresaGlobal", empresa, "ecfGlobal", empresa.ecf, "configGlobal", New ConfigBLL().retornaConfig(),
-                       "lojaglobal", New lojaBLL().selecionaLoja(), "assinar", assinar, "WSNFCe", New WebServicesNFCe()}
-        For i = 0 To globais.Length - 1 Step 2
-            modulo.GetField(globais(i)).SetValue(Nothing, globais(i + 1))
-        Next
+        Telas.CarregarGlobais()
         form = New frmPrincipal
         Return form
     End Function

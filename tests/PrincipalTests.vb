@@ -18,7 +18,7 @@ Public Class PrincipalTests
         ' A SEFAZ substituta guarda as chaves da classe inteira: cada teste numera a partir de outro número.
         Banco.Sql("UPDATE empresa SET numnfce = " & proximoNumero & "; UPDATE config SET tempesperacnsultnfce = 1")
         proximoNumero += 10
-        GetType(frmPrincipal).Assembly.GetType("NFCeTaltatix.My.MyApplication").GetMethod("CarregarGlobais", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
+        Telas.CarregarGlobais()
         form = New frmPrincipal
     End Sub
 

@@ -6,6 +6,16 @@ Imports System.Windows.Forms
 ''' Roda manipuladores das telas do programa respondendo e fechando as mensagens que elas mostram.
 ''' </summary>
 Public Module Telas
+    ''' <summary>
+    ''' Carrega os globais do módulo pelo próprio início do programa (MyApplication.CarregarGlobais)
+    ''' e devolve a empresa carregada (empresaGlobal).
+    ''' </summary>
+    Public Function CarregarGlobais() As empresaType
+        Dim programa = GetType(NFCeTaltatix.frmPrincipal).Assembly
+        programa.GetType("NFCeTaltatix.My.MyApplication").GetMethod("CarregarGlobais", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
+        Return programa.GetType("NFCeTaltatix.ModuleNFCe").GetField("empresaGlobal").GetValue(Nothing)
+    End Function
+
     ''' <summary>Roda o manipulador (privado) da tela e devolve o texto das mensagens que ele mostrou.</summary>
     Public Function Clicar(tela As Object, metodo As String, Optional respostas As String() = Nothing, Optional args As Object() = Nothing) As List(Of String)
         Dim vistas As New List(Of String), fila As New Queue(Of String)(If(respostas, {}))
