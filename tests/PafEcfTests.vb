@@ -50,7 +50,7 @@ Public Class PafEcfTests
         Programa("1")
         Assert.Equal({"Reduçao Z 0 Recebido", "Estoque 0 Recebido"}, Tick(form))
         Assert.Equal("1 0 0 1|0 1 0 1", Respostas())
-        Dim rz = Directory.GetFiles(Path.Combine(pasta, "reducaoz"), "RZ-*.xml").Single()
+        Dim rz = Banco.Sql("SELECT arquivo FROM ecfimprimir")
         Assert.Contains("<Signature", File.ReadAllText(rz))
         Using zip As New ZipArchive(File.OpenRead(Path.ChangeExtension(rz, "zip")))
             Assert.Equal(File.ReadAllText(rz), New StreamReader(zip.Entries.Single().Open()).ReadToEnd())
