@@ -4,8 +4,8 @@ Imports System.Windows.Forms
 
 ''' <summary>
 ''' A janela principal pelo seu próprio código: o início (globais do banco semeado), o Load, os
-''' ticks do envio automático contra a SEFAZ substituta, a contingência conciliada e as listas das
-''' abas. Os caminhos com MsgBox/InputBox (e a bandeja, que pede gerenciador de janelas) ficam de fora.
+''' ticks do envio automático contra a SEFAZ substituta, a contingência conciliada, as listas das
+''' abas e os botões das abas pelos seus manipuladores (a bandeja, que pede gerenciador de janelas, fica de fora).
 ''' </summary>
 Public Class PrincipalTests
     Implements IClassFixture(Of SefazSubstituta), IDisposable
@@ -51,6 +51,13 @@ Public Class PrincipalTests
 
     Private Sub Tick()
         Chamar("timerEnvio_Tick", Nothing, EventArgs.Empty)
+    End Sub
+
+    ''' <summary>Lista a aba e clica na linha da nota, como o usuário antes de um botão da aba.</summary>
+    Private Sub Selecionar(carrega As String, grade As String, coluna As Integer, valor As String)
+        Chamar(carrega)
+        Dim g As DataGridView = Campo(grade)
+        g.CurrentCell = g.Rows.Cast(Of DataGridViewRow).Single(Function(r) r.Cells(coluna).Value.ToString = valor).Cells(1)
     End Sub
 
     <Fact>
@@ -99,6 +106,90 @@ Public Class PrincipalTests
         GetType(frmPrincipal).GetField("emExecucao", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(form, False)
         Assert.True(conciliacao.Join(10000))
         Assert.Equal("S 9", Banco.Sql("SELECT statusenvio, SUBSTRING(chave, 35, 1) FROM nfce WHERE idnfce = 1 AND protocolo <> ''").Replace(vbTab, " "))
+    End Sub
+
+    <Fact>
+    Public Sub ConsultarStatusServicoMostraOMotivoDaSefaz()
+        Assert.Equal({"Retorno: Serviço em Operação"}, Telas.Clicar(form, "btnConsultar_Click"))
+    End Sub
+
+    <Fact>
+    Public Sub CancelarNFceRecusaSenhaEMotivoCurtoECancelaANotaSelecionada()
+        Tick()
+        Selecionar("carregaNFCeTransmitidas", "dgvNfceTransmitidas", 0, "1")
+        Assert.Equal({"Senha Restrita", "Senha inválida"}, Telas.Clicar(form, "btnCancelarNFCe_Click", {"1234"}))
+        Dim senha = (20 + Now.Day).ToString & (11 + Now.Month).ToString
+        Dim vistas = Telas.Clicar(form, "btnCancelarNFCe_Click", {senha, "curto", "Cliente desistiu da compra"})
+        Assert.Contains("O motivo é obrigatório e deve ter no mínimo 15 caracteres", vistas)
+        Assert.Equal("NFCe Cancelado com sucesso!", vistas.Last())
+        Assert.Equal("S 15 Cliente desistiu da compra", Banco.Sql("SELECT statuscancelamento, LENGTH(protocolocancelamento), motivocancelamento FROM nfce WHERE idnfce = 1").Replace(vbTab, " "))
+        Assert.Empty(Coluna("dgvNfceTransmitidas", 0))
+    End Sub
+
+    <Fact>
+    Public Sub InutilizarGravaAFaixaComProtocoloERecusaFinalMenor()
+        Dim cnpjs As ComboBox = Campo("cbxCnpj")
+        cnpjs.Items.Add(Modulo("empresaGlobal").cnpj)
+        cnpjs.SelectedIndex = 0
+        Dim inutilizar = Function(inicio As String, final As String)
+                             Campo("txtNroInicio").Text = inicio
+                             Campo("txtNroFinal").Text = final
+                             Return Telas.Clicar(form, "btnInutilizar_Click", {"Numeracao nao utilizada"}, ate:=Function() Not CType(Campo("threadContingencia"), Thread).IsAlive).Last()
+                         End Function
+        Assert.Equal("Inutilização homologada com sucesso.", inutilizar("50", "60"))
+        Assert.Equal("50 60 15", Banco.Sql("SELECT nroinicio, nrofinal, LENGTH(protocolo) FROM nfce_inutilizacao").Replace(vbTab, " "))
+        Assert.Equal("Nro final deve ser maior ou igual ao inicial", inutilizar("60", "50"))
+    End Sub
+
+    <Fact>
+    Public Sub ReimprimirDanfImprimeANotaSelecionada()
+        Banco.Sql("UPDATE nfce SET impresso = 'S'")
+        Tick()
+        Selecionar("carregaNFCeTransmitidas", "dgvNfceTransmitidas", 0, "1")
+        Dim desde = Now
+        Chamar("btnReimprimir_Click", Nothing, EventArgs.Empty)
+        Assert.Contains("Protocolo de autorização: " & Banco.Sql("SELECT protocolo FROM nfce WHERE idnfce = 1"), Impressos.Impresso(desde, "Protocolo de autorização"))
+    End Sub
+
+    <Fact>
+    Public Sub ReimprimirCancelamentoImprimeACanceladaSelecionada()
+        Dim chave = "41261211222333000181650010000000031000000031"
+        Banco.Sql("UPDATE nfce SET numnfce = 3, serienfce = 1, chave = '" & chave & "', protocolo = '141260000000003', statuscancelamento = 'S', protocolocancelamento = '141260000000099' WHERE idnfce = 3")
+        Selecionar("carregaNFCeCanceladas", "dgvCanceladas", 0, "3")
+        Dim desde = Now
+        Chamar("btnreimpcan_Click", Nothing, EventArgs.Empty)
+        Dim impresso = Impressos.Impresso(desde, chave)
+        For Each esperado In {"CANCELADA", "Protocolo de cancelamento: 141260000000099", "Motivo: Cliente desistiu da entrega", "1 PAO FRANCES KG"}
+            Assert.Contains(esperado, impresso)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub EnviarNFCeEmailRecusaEnderecoSemArrobaEMandaODanfeEmPdf()
+        Tick()
+        Selecionar("carregaNFCeTransmitidas", "dgvNfceTransmitidas", 0, "1")
+        Using smtp As New SmtpSubstituto
+            Assert.Equal({"Digite o Email", "Favor inserir um email valido!"}, Telas.Clicar(form, "Button1_Click", {"cliente.loja.test"}))
+            Assert.Equal({"Digite o Email", "Email Enviado com Sucesso!"}, Telas.Clicar(form, "Button1_Click", {"cliente@loja.test"}))
+            Dim chave = Banco.Sql("SELECT chave FROM nfce WHERE idnfce = 1")
+            Assert.Contains("name=" & chave & ".PDF", smtp.Mensagens().Single())
+            Dim danfe = Impressos.Texto(pasta & "/NFCE/PDF/" & chave & ".PDF")
+            For Each esperado In {"PADARIA PAO QUENTE LTDA", "CNPJ: 11.222.333/0001-81", "1 PAO FRANCES KG", "1,5 UN x 10,00 = 15,00", "2 REFRIGERANTE LATA", "Valor a Pagar R$ 20,50",
+                                  "DINHEIRO 20,50", "Protocolo de autorização: " & Banco.Sql("SELECT protocolo FROM nfce WHERE idnfce = 1"), "CONSUMIDOR NÃO IDENTIFICADO"}
+                Assert.Contains(esperado, danfe)
+            Next
+            Assert.DoesNotContain("CONTINGÊNCIA", danfe)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PendentesEnviaAsMarcadasERemoveAsListadas()
+        Chamar("carregaNfcePendentes")
+        CType(Campo("dgvNfcePendentes"), DataGridView).Rows(0).Cells(0).Value = True
+        Assert.Equal({"Total Selecionado para envio: 1" & vbNewLine & " Total Enviado: 1" & vbNewLine & " Total Erro: 0"}, Telas.Clicar(form, "btnEnviarNFce_Click"))
+        Assert.Equal("1", Banco.Sql("SELECT idnfce FROM nfce WHERE protocolo <> ''"))
+        Assert.Equal({"2 NFCe's Removidas com Sucesso!"}, Telas.Clicar(form, "btnRemover_Click"))
+        Assert.Equal("1", Banco.Sql("SELECT GROUP_CONCAT(idnfce) FROM nfce"))
     End Sub
 
     <Fact>
