@@ -261,6 +261,7 @@ Namespace NFe.nfe
         Public Property orig As Torig
         Public Property CST As TNFeInfNFeDetImpostoICMSICMS70CST
         Public Property modBC As TNFeInfNFeDetImpostoICMSICMS70ModBC
+        Public Property pRedBC As String
         Public Property vBC As String
         Public Property pICMS As String
         Public Property vICMS As String
@@ -293,6 +294,8 @@ Namespace NFe.nfe
     Public Class TNFeInfNFeDetImpostoICMSICMSSN101
         Public Property orig As Torig
         Public Property CSOSN As TNFeInfNFeDetImpostoICMSICMSSN101CSOSN
+        Public Property pCredSN As String
+        Public Property vCredICMSSN As String
     End Class
     Public Enum TNFeInfNFeDetImpostoICMSICMSSN101CSOSN
         <XmlEnum("101")> Item101

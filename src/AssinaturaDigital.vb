@@ -33,14 +33,6 @@ Public Class AssinaturaDigital
             Dim xml As String = objStream.ReadToEnd
             objStream.Close()
             Try
-                ' Deletion errors are ignored. The file is recreated with FileMode.Create only
-                ' after the signature has been computed.
-                IO.File.Delete(arquivo)
-            Catch ex As Exception
-
-            End Try
-
-            Try
 
                 ' Reading the key algorithm makes an unset or unusable certificate throw here,
                 ' which is reported as code 1.
@@ -121,6 +113,15 @@ Public Class AssinaturaDigital
                         ' The signature becomes the last child of the signed element's parent,
                         ' so it sits after that element as a sibling.
                         doc.GetElementsByTagName(pUri).Item(0).ParentNode.AppendChild(doc.ImportNode(xmlDigitalSignature, True))
+
+                        Try
+                            ' Deletion errors are ignored. The original file is replaced only
+                            ' now that the signature has been computed, so a refusal above
+                            ' leaves it as it was.
+                            IO.File.Delete(arquivo)
+                        Catch ex As Exception
+
+                        End Try
 
                         Try
                             ' The match ignores case and must fall after the first character

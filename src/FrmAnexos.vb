@@ -19,11 +19,13 @@ Public Class FrmAnexos
     End Sub
 
     Private Sub btnVisualizar_Click(sender As Object, e As EventArgs) Handles btnVisualizar.Click
-        ' Needs a selected row. Every call overwrites the same fixed file before opening it.
+        ' Needs a selected row. Each call writes a file of its own in the temporary folder, so an
+        ' attachment still open in the viewer is neither overwritten nor in the way.
         Dim conteudo As Byte() = DgvAnexos.SelectedRows(0).Cells(5).Value
         Dim fullpathAnexo = DgvAnexos.SelectedRows(0).Cells(6).Value.ToString()
         Dim extensao As String = fullpathAnexo.Substring(fullpathAnexo.LastIndexOf("."))
-        System.IO.File.WriteAllBytes($"c:\taltatix\anexo{extensao}", conteudo)
-        Process.Start($"c:\taltatix\anexo{extensao}")
+        Dim arquivo As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), $"anexo-{Guid.NewGuid()}{extensao}")
+        System.IO.File.WriteAllBytes(arquivo, conteudo)
+        Process.Start(arquivo)
     End Sub
 End Class

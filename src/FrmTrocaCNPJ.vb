@@ -28,14 +28,16 @@ Public Class FrmTrocaCNPJ
     End Sub
 
     Private Sub btnPesquisar_Click(sender As Object, e As EventArgs) Handles btnPesquisar.Click
-        ' "." is the label's initial text, so it means no file was chosen yet.
-        If lblArquivo.Text <> "." And txtSerie.Text.Length > 0 And txtNumero.Text.Length > 0 Then
+        ' "." is the label's initial text, so it means no file was chosen yet. Series and number
+        ' must be whole numbers.
+        Dim serie, numero As Integer
+        If lblArquivo.Text <> "." And Integer.TryParse(txtSerie.Text, serie) And Integer.TryParse(txtNumero.Text, numero) Then
 
             Dim configBll As New ConfigBLL
             Dim bytes As Byte() = File.ReadAllBytes(lblArquivo.Text)
             ' The form closes only when saving succeeds; otherwise it stays open for another try.
-            If configBll.AlteraSerieNumNFCe(CInt(txtSerie.Text),
-                                      CInt(txtNumero.Text),
+            If configBll.AlteraSerieNumNFCe(serie,
+                                      numero,
                                       bytes,
                                       lblArquivo.Text,
                                       empresa) Then

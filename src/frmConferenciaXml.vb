@@ -107,9 +107,10 @@ Public Class frmConferenciaXml
                         Dim nfceComChave As List(Of NFCeType) = nfceBd.Where(Function(x) x.numNfce = i).ToList
 
 
-                        ' The key always uses the initial date, so yyMM and the year factor come
-                        ' from the start of the range for every number checked.
-                        Dim chave As String = gerarChave(i, Me.txtDataInicial.Text, Me.cmbNroSerie.Text)
+                        ' The key uses the date of the record with this number, or of the nearest
+                        ' lower number, so yyMM and the year factor follow the month it was issued in.
+                        Dim chave As String = gerarChave(i, nfceBd.Where(Function(x) x.numNfce <= i).OrderBy(Function(x) x.numNfce).Last.data, Me.cmbNroSerie.Text)
+                        If IsNothing(chave) Then Continue For
 
 
                         Dim xmlretorno As New Xml.XmlDocument
@@ -354,9 +355,9 @@ Public Class frmConferenciaXml
 
                 Dim arquivosCanceladas As System.Collections.ObjectModel.ReadOnlyCollection(Of String) = My.Computer.FileSystem.GetFiles(Me.txtCaminhoCanceladas.Text)
                 For Each arquivo In arquivosCanceladas
-                    ' Unlike the sent folder, this extension test is case-sensitive. Names
-                    ' containing "CANC-" are skipped.
-                    If Path.GetExtension(arquivo) = ".xml" AndAlso Not arquivo.ToUpper.Contains("CANC-") Then
+                    ' As in the sent folder, the extension test ignores case. Names containing
+                    ' "CANC-" are skipped.
+                    If Path.GetExtension(arquivo).ToUpper = ".XML" AndAlso Not arquivo.ToUpper.Contains("CANC-") Then
                         Xml.Load(arquivo)
                         Dim datacanc As Date = Xml.GetElementsByTagName("dhEmi").Item(0).InnerText
 
@@ -567,20 +568,19 @@ Public Class frmConferenciaXml
 
                         ' Id is "ID" + UF code + two-digit current year + CNPJ + 65 + series (3) +
                         ' first number (9) + last number (9). The year comes from Now, not from
-                        ' the invoice date, and the series comes from the company settings, not
-                        ' from the series chosen in the check.
+                        ' the invoice date, and the series is the one chosen in the check.
                         xml = "<?xml version=""1.0"" encoding=""UTF-8"" ?> " & _
                         "<inutNFe xmlns=""http://www.portalfiscal.inf.br/nfe"" versao=""4.00""> " & _
                         "<infInut Id=""ID" & CODUF(empresaGlobal.estado) & Format(Now, "yy") &
                         IIf(cnpjAux = empresaGlobal.cnpj, empresaGlobal.cnpj, lojaglobal.CNPJAUX) & "65" & Microsoft.VisualBasic.Right(
-                        New String("0", 3) & IIf(cnpjAux = empresaGlobal.cnpj, empresaGlobal.serieNFCe, empresaGlobal.serieNFCeAux), 3) &
+                        New String("0", 3) & IIf(cnpjAux = empresaGlobal.cnpj, cmbNroSerie.Text.Trim, empresaGlobal.serieNFCeAux), 3) &
                         Microsoft.VisualBasic.Right(New String("0", 9) & inutD.nroInicio, 9) & Microsoft.VisualBasic.Right(New String("0", 9) & inutD.nroFinal, 9) &
                         """>" & "<tpAmb>" & configGlobal.tpAmbNFCe & "</tpAmb>" & "<xServ>INUTILIZAR</xServ>" _
                             & "<cUF>" & CODUF(empresaGlobal.estado) & "</cUF>" & "<ano>" & Format(Now, "yy") & "</ano> " &
                             "<CNPJ>" & IIf(cnpjAux = empresaGlobal.cnpj, empresaGlobal.cnpj, lojaglobal.CNPJAUX) & "</CNPJ>" &
-                        "<mod>65</mod>" & "<serie>" & IIf(cnpjAux = empresaGlobal.cnpj, empresaGlobal.serieNFCe, empresaGlobal.serieNFCeAux) & "</serie>" _
+                        "<mod>65</mod>" & "<serie>" & IIf(cnpjAux = empresaGlobal.cnpj, cmbNroSerie.Text.Trim, empresaGlobal.serieNFCeAux) & "</serie>" _
                         & "<nNFIni>" & inutD.nroInicio & "</nNFIni>" & "<nNFFin>" & inutD.nroFinal & "</nNFFin>" &
-                        "<xJust>I" & inutD.justificativa & "</xJust>" & "</infInut>" & "</inutNFe>"
+                        "<xJust>" & inutD.justificativa & "</xJust>" & "</infInut>" & "</inutNFe>"
 
                         xmlinut.LoadXml(xml)
 

@@ -65,7 +65,7 @@ Public Class frmConfiguracao
 
     Private Sub btnSelecionar_Click(sender As Object, e As EventArgs) Handles btnSelecionar.Click
 
-        Dim certificado = selecionaNomeCertificado()
+        Dim certificado = selecionaNomeCertificado(True)
 
         If certificado.Trim.Length > 0 Then
             txtCertificado.Text = certificado
@@ -77,9 +77,10 @@ Public Class frmConfiguracao
 
     ''' <summary>
     ''' Opens the current user's personal store, filters it to valid signing certificates and shows
-    ''' the picker. Returns the chosen subject DN, or "" when the picker is cancelled.
+    ''' the picker. Returns the chosen subject DN, or "" when the picker is cancelled. Only a
+    ''' certificate picked for the main store (principal) replaces scollection, which Save signs with.
     ''' </summary>
-    Private Function selecionaNomeCertificado() As String
+    Private Function selecionaNomeCertificado(Optional principal As Boolean = False) As String
 
         Dim oCertificado As New System.Security.Cryptography.X509Certificates.X509Certificate2
         Dim store As New X509Certificates.X509Store
@@ -92,14 +93,15 @@ Public Class frmConfiguracao
         retorno = store.Certificates
         collectionfiltrada = retorno.Find(X509FindType.FindByTimeValid, DateTime.Now, True)
         collectionfiltrada = collectionfiltrada.Find(X509FindType.FindByKeyUsage, X509KeyUsageFlags.DigitalSignature, True)
-        scollection = X509Certificates.X509Certificate2UI.SelectFromCollection(collectionfiltrada, "Certificados Digitais disponíveis", "Selecione o certificado digital para uso no aplicativo", X509Certificates.X509SelectionFlag.SingleSelection)
+        Dim selecionados = X509Certificates.X509Certificate2UI.SelectFromCollection(collectionfiltrada, "Certificados Digitais disponíveis", "Selecione o certificado digital para uso no aplicativo", X509Certificates.X509SelectionFlag.SingleSelection)
 
         Try
 
-            If scollection.Count > 0 Then
+            If selecionados.Count > 0 Then
                 ' The subject DN is the same form that Load passes to
                 ' FindBySubjectDistinguishedName.
-                certificado = scollection(0).SubjectName.Name
+                certificado = selecionados(0).SubjectName.Name
+                If principal Then scollection = selecionados
             End If
 
             Return certificado
@@ -130,9 +132,8 @@ Public Class frmConfiguracao
             If isvalid_senhaSuperRestrita(InputBox("Senha Super Restrita", "*"), empresaGlobal.cnpj) Then
 
                 If txtCertificado.Text.Trim.Length > 0 Then
-                    ' scollection holds the load-time match or whatever the last Selecionar button
-                    ' picked, on any tab. A failed certificate step only shows a message, and the
-                    ' save goes on.
+                    ' scollection holds the load-time match or the main store's last pick. A failed
+                    ' certificate step only shows a message, and the save goes on.
                     If scollection.Count > 0 Then
 
                         empresaGlobal.certificado = txtCertificado.Text
@@ -158,12 +159,16 @@ Public Class frmConfiguracao
                     txtNroNfceAux.Text = "0"
                 End If
 
+                If txtNroNfceAux3.Text.Trim = "" Then
+                    txtNroNfceAux3.Text = "0"
+                End If
+
                 If Not IsNumeric(txtSerieAux.Text) Then
                     MsgBox("Serie auxiliar inválida.", MsgBoxStyle.Exclamation)
                     Exit Sub
                 End If
 
-                If Not IsNumeric(txtNroNfceAux.Text) Then
+                If Not IsNumeric(txtNroNfceAux.Text) Or Not IsNumeric(txtNroNfceAux3.Text) Then
                     MsgBox("Numero NFC-e auxiliar inválido.", MsgBoxStyle.Exclamation)
                     Exit Sub
                 End If
@@ -197,7 +202,8 @@ Public Class frmConfiguracao
                             Exit Sub
                         End If
 
-                        ' The same two-step limit for the second extra store.
+                        ' The same two-step limit for the second extra store, whose blank number
+                        ' was also turned into "0" above.
                         If NFCeTaltatix.ModuleNFCe.empresaGlobal.serieNFCeAux3 = txtSerieAux3.Text AndAlso
                             NFCeTaltatix.ModuleNFCe.empresaGlobal.numNFCeaux3 > 0 AndAlso
                             Math.Abs(txtNroNfceAux3.Text - NFCeTaltatix.ModuleNFCe.empresaGlobal.numNFCeaux3) > 2 Then

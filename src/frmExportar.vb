@@ -83,9 +83,10 @@ Public Class frmExportar
             Try
                 Dim lista As List(Of NFCeType) = bllnfce.selecionaNfceExportXML(e.Argument.dataInicial, e.Argument.dataFinal, e.Argument.serie)
                 If lista.Count > 0 Then
-                    ' DoWork runs off the UI thread, so the bar's Maximum is set through Invoke.
-                    ' One step per record fills the bar exactly after the last record.
+                    ' DoWork runs off the UI thread, so the bar is reset and its Maximum set through
+                    ' Invoke. One step per record fills the bar exactly after the last record.
                     Me.Invoke(Sub(x)
+                                  progressBar.Value = 0
                                   progressBar.Maximum = x
                               End Sub, lista.Count)
                     ' Day and month are not zero-padded. Day 5 of month 3 appears as "5-3-"
@@ -119,7 +120,7 @@ Public Class frmExportar
                             End If
                             ' XML sources are tried in order: stored bytes, then a PROT- file
                             ' named after the file name in item.arquivo, then a PROT- file named
-                            ' from idNfce and the company's current series and number. If none
+                            ' from the record's idNfce, series and number. If none
                             ' exists, no XML is written for this record, but progress still
                             ' advances.
                             If Not IsNothing(item.xml) AndAlso item.xml.Length > 0 Then
@@ -130,8 +131,8 @@ Public Class frmExportar
                                 ' rerunning into the same folder replaces earlier copies.
                                 File.Copy(DiretorioAplicativo() & String.Format("\nfce\envio\concretizadas\PROT-{0}", Mid(item.arquivo, item.arquivo.LastIndexOf("\") + 2)), String.Format("{0}\{1}\{2}-{3}-{4}\canceladas\{5}.xml", path, item.serieNfce, item.data.Day, item.data.Month, item.data.Year, item.chave), True)
 
-                            ElseIf File.Exists(DiretorioAplicativo() & String.Format("\nfce\envio\concretizadas\PROT-{0}-{1}-{2}.XML", item.idNfce.ToString, completa(empresaGlobal.serieNFCe, "0", 3, "L"), empresaGlobal.numNFCe)) Then
-                                File.Copy(DiretorioAplicativo() & String.Format("\nfce\envio\concretizadas\PROT-{0}-{1}-{2}.XML", item.idNfce.ToString, completa(empresaGlobal.serieNFCe, "0", 3, "L"), empresaGlobal.numNFCe), String.Format("{0}\{1}\{2}-{3}-{4}\canceladas\{5}.xml", path, item.serieNfce, item.data.Day, item.data.Month, item.data.Year, item.chave), True)
+                            ElseIf File.Exists(DiretorioAplicativo() & String.Format("\nfce\envio\concretizadas\PROT-{0}-{1}-{2}.XML", item.idNfce.ToString, completa(item.serieNfce, "0", 3, "L"), item.numNfce)) Then
+                                File.Copy(DiretorioAplicativo() & String.Format("\nfce\envio\concretizadas\PROT-{0}-{1}-{2}.XML", item.idNfce.ToString, completa(item.serieNfce, "0", 3, "L"), item.numNfce), String.Format("{0}\{1}\{2}-{3}-{4}\canceladas\{5}.xml", path, item.serieNfce, item.data.Day, item.data.Month, item.data.Year, item.chave), True)
                             End If
 
                             If Not IsNothing(item.xmlCancelado) AndAlso item.xmlCancelado.Length > 0 Then
@@ -153,8 +154,8 @@ Public Class frmExportar
                             ElseIf item.arquivo.Trim.Length > 0 AndAlso File.Exists(DiretorioAplicativo() & String.Format("\nfce\envio\concretizadas\PROT-{0}", Mid(item.arquivo, item.arquivo.LastIndexOf("\") + 2))) Then
                                 File.Copy(DiretorioAplicativo() & String.Format("\nfce\envio\concretizadas\PROT-{0}", Mid(item.arquivo, item.arquivo.LastIndexOf("\") + 2)), String.Format("{0}\{1}\{2}-{3}-{4}\{5}.xml", path, item.serieNfce, item.data.Day, item.data.Month, item.data.Year, item.chave), True)
 
-                            ElseIf File.Exists(DiretorioAplicativo() & String.Format("\nfce\envio\concretizadas\PROT-{0}-{1}-{2}.XML", item.idNfce.ToString, completa(empresaGlobal.serieNFCe, "0", 3, "L"), empresaGlobal.numNFCe)) Then
-                                File.Copy(DiretorioAplicativo() & String.Format("\nfce\envio\concretizadas\PROT-{0}-{1}-{2}.XML", item.idNfce.ToString, completa(empresaGlobal.serieNFCe, "0", 3, "L"), empresaGlobal.numNFCe), String.Format("{0}\{1}\{2}-{3}-{4}\{5}.xml", path, item.serieNfce, item.data.Day, item.data.Month, item.data.Year, item.chave), True)
+                            ElseIf File.Exists(DiretorioAplicativo() & String.Format("\nfce\envio\concretizadas\PROT-{0}-{1}-{2}.XML", item.idNfce.ToString, completa(item.serieNfce, "0", 3, "L"), item.numNfce)) Then
+                                File.Copy(DiretorioAplicativo() & String.Format("\nfce\envio\concretizadas\PROT-{0}-{1}-{2}.XML", item.idNfce.ToString, completa(item.serieNfce, "0", 3, "L"), item.numNfce), String.Format("{0}\{1}\{2}-{3}-{4}\{5}.xml", path, item.serieNfce, item.data.Day, item.data.Month, item.data.Year, item.chave), True)
                             End If
 
 
@@ -168,9 +169,9 @@ Public Class frmExportar
                     Dim zip = String.Format("xmls_{0}-{1}-{2}_{3}-{4}-{5}.zip", e.Argument.dataInicial.Day, e.Argument.dataInicial.Month, e.Argument.dataInicial.Year, e.Argument.dataFinal.Day, e.Argument.dataFinal.Month, e.Argument.dataFinal.Year)
                     Dim pathz As String = String.Format("{0}\{1}", e.Argument.path, zip)
                     ' The zip goes into the chosen folder beside the export folder, not inside it,
-                    ' so it never contains itself. CreateFromDirectory throws if the zip already
-                    ' exists. The catch below then reports it, after the XML files have already
-                    ' been written.
+                    ' so it never contains itself. A zip left by an earlier export of the same
+                    ' range is replaced.
+                    If File.Exists(pathz) Then File.Delete(pathz)
                     ZipFile.CreateFromDirectory(path, pathz)
                     MsgBox("Xmls exportados com sucesso", vbInformation)
                     If MsgBox("Deseja encaminhar Xmls por email?", vbYesNo) = MsgBoxResult.Yes Then
@@ -205,6 +206,7 @@ Public Class frmExportar
                 Dim lista As List(Of NFCeType) = bllnfce.selecionaNfceExportXML(e.Argument.dataInicial, e.Argument.dataFinal, e.Argument.serie)
                 If lista.Count > 0 Then
                     Me.Invoke(Sub(x)
+                                  progressBar.Value = 0
                                   progressBar.Maximum = x
                               End Sub, lista.Count)
                     path = String.Format("{0}\xmls_{1}-{2}-{3}_{4}-{5}-{6}", e.Argument.path,
@@ -249,8 +251,8 @@ Public Class frmExportar
                             ElseIf item.arquivo.Trim.Length > 0 AndAlso File.Exists(DiretorioAplicativo() & String.Format("\nfce\envio\concretizadas\PROT-{0}", Mid(item.arquivo, item.arquivo.LastIndexOf("\") + 2))) Then
                                 File.Copy(DiretorioAplicativo() & String.Format("\nfce\envio\concretizadas\PROT-{0}", Mid(item.arquivo, item.arquivo.LastIndexOf("\") + 2)), String.Format("{0}\{1}\{2}-{3}\canceladas\{4}.xml", path, nomepasta, item.data.Month, item.data.Year, item.chave), True)
 
-                            ElseIf File.Exists(DiretorioAplicativo() & String.Format("\nfce\envio\concretizadas\PROT-{0}-{1}-{2}.XML", item.idNfce.ToString, completa(empresaGlobal.serieNFCe, "0", 3, "L"), empresaGlobal.numNFCe)) Then
-                                File.Copy(DiretorioAplicativo() & String.Format("\nfce\envio\concretizadas\PROT-{0}-{1}-{2}.XML", item.idNfce.ToString, completa(empresaGlobal.serieNFCe, "0", 3, "L"), empresaGlobal.numNFCe), String.Format("{0}\{1}\{2}-{3}\canceladas\{4}.xml", path, nomepasta, item.data.Month, item.data.Year, item.chave), True)
+                            ElseIf File.Exists(DiretorioAplicativo() & String.Format("\nfce\envio\concretizadas\PROT-{0}-{1}-{2}.XML", item.idNfce.ToString, completa(item.serieNfce, "0", 3, "L"), item.numNfce)) Then
+                                File.Copy(DiretorioAplicativo() & String.Format("\nfce\envio\concretizadas\PROT-{0}-{1}-{2}.XML", item.idNfce.ToString, completa(item.serieNfce, "0", 3, "L"), item.numNfce), String.Format("{0}\{1}\{2}-{3}\canceladas\{4}.xml", path, nomepasta, item.data.Month, item.data.Year, item.chave), True)
                             End If
 
                             If Not IsNothing(item.xmlCancelado) AndAlso item.xmlCancelado.Length > 0 Then
@@ -269,8 +271,8 @@ Public Class frmExportar
                             ElseIf item.arquivo.Trim.Length > 0 AndAlso File.Exists(DiretorioAplicativo() & String.Format("\nfce\envio\concretizadas\PROT-{0}", Mid(item.arquivo, item.arquivo.LastIndexOf("\") + 2))) Then
                                 File.Copy(DiretorioAplicativo() & String.Format("\nfce\envio\concretizadas\PROT-{0}", Mid(item.arquivo, item.arquivo.LastIndexOf("\") + 2)), String.Format("{0}\{1}\{2}-{3}\{4}.xml", path, nomepasta, item.data.Month, item.data.Year, item.chave), True)
 
-                            ElseIf File.Exists(DiretorioAplicativo() & String.Format("\nfce\envio\concretizadas\PROT-{0}-{1}-{2}.XML", item.idNfce.ToString, completa(empresaGlobal.serieNFCe, "0", 3, "L"), empresaGlobal.numNFCe)) Then
-                                File.Copy(DiretorioAplicativo() & String.Format("\nfce\envio\concretizadas\PROT-{0}-{1}-{2}.XML", item.idNfce.ToString, completa(empresaGlobal.serieNFCe, "0", 3, "L"), empresaGlobal.numNFCe), String.Format("{0}\{1}\{2}-{3}\{4}.xml", path, nomepasta, item.data.Month, item.data.Year, item.chave), True)
+                            ElseIf File.Exists(DiretorioAplicativo() & String.Format("\nfce\envio\concretizadas\PROT-{0}-{1}-{2}.XML", item.idNfce.ToString, completa(item.serieNfce, "0", 3, "L"), item.numNfce)) Then
+                                File.Copy(DiretorioAplicativo() & String.Format("\nfce\envio\concretizadas\PROT-{0}-{1}-{2}.XML", item.idNfce.ToString, completa(item.serieNfce, "0", 3, "L"), item.numNfce), String.Format("{0}\{1}\{2}-{3}\{4}.xml", path, nomepasta, item.data.Month, item.data.Year, item.chave), True)
                             End If
                         End If
 
@@ -279,6 +281,7 @@ Public Class frmExportar
                     Next
                     Dim zip = String.Format("xmls_{0}-{1}-{2}_{3}-{4}-{5}.zip", e.Argument.dataInicial.Day, e.Argument.dataInicial.Month, e.Argument.dataInicial.Year, e.Argument.dataFinal.Day, e.Argument.dataFinal.Month, e.Argument.dataFinal.Year)
                     Dim pathz As String = String.Format("{0}\{1}", e.Argument.path, zip)
+                    If File.Exists(pathz) Then File.Delete(pathz)
                     ZipFile.CreateFromDirectory(path, pathz)
                     MsgBox("Xmls exportados com sucesso", vbInformation)
                     If MsgBox("Deseja encaminhar Xmls por email?", vbYesNo) = MsgBoxResult.Yes Then

@@ -35,6 +35,8 @@ Partial Public Class frmPrincipal
                 End If
 
             End If
+            ' The transmission is over, so an error below is not recorded on that receipt.
+            nfeType = New NFCeType
 
             ' An exception from one print skips the remaining prints and the cancellation for this
             ' tick.
@@ -50,9 +52,9 @@ Partial Public Class frmPrincipal
 
             atualizaInfo()
         Catch ex As Exception
-            ' nfeType holds the last receipt taken in this tick, so a failure after the
-            ' cancellation query is recorded on the receipt being cancelled. Only a receipt with a
-            ' positive id is marked "N" with the error message.
+            ' nfeType holds the receipt being transmitted or cancelled, so a failure in either is
+            ' recorded on it; during the prints it is empty. Only a receipt with a positive id is
+            ' marked "N" with the error message.
             If Not IsNothing(nfeType) Then
                 If nfeType.idNfce > 0 Then
                     nfeType.statusEnvio = "N"

@@ -53,7 +53,7 @@ Partial Public Class frmPrincipal
                            "<detEvento versao=""1.00"">" &
                            "<descEvento>Cancelamento</descEvento>" &
                            "<nProt>" & nfce.protocolo & "</nProt>" &
-                           "<xJust>" & Types.funcoes.TiraAcento(nfce.motivoCancelamento) & "</xJust>" &
+                           "<xJust>" & System.Security.SecurityElement.Escape(Types.funcoes.TiraAcento(nfce.motivoCancelamento)) & "</xJust>" &
                            "</detEvento>" &
                            "</infEvento>" &
                            "</evento>" &
@@ -230,9 +230,10 @@ Partial Public Class frmPrincipal
             End If
 
             'motivo deve conter o status da operação
-            motivo = xmlRetorno.GetElementsByTagName("infProt").Item(0)("xMotivo").InnerText
+            motivo = If(xmlRetorno.GetElementsByTagName("infProt").Count > 0, xmlRetorno.GetElementsByTagName("infProt").Item(0)("xMotivo"), xmlRetorno.GetElementsByTagName("xMotivo").Item(0)).InnerText
             ' motivo is read once from the first response and reused for every later outcome. A
-            ' first response without infProt fails there and ends in the outer Catch.
+            ' first response without infProt, such as batch in processing (105), gives its own
+            ' xMotivo.
             conta = 1
 
 

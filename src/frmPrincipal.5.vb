@@ -157,6 +157,8 @@ Partial Public Class frmPrincipal
                     End If
 
                 Catch ex As Exception
+                    log("Erro na conciliação da contingência. Detalhes: " & ex.Message)
+                    If emExecucao Then Thread.Sleep(60000)
                 End Try
             Else
                 Thread.Sleep(60000)
@@ -329,6 +331,8 @@ Partial Public Class frmPrincipal
                 If utilitarios.funcoes.InputBox("Senha Restrita", "*") = (20 + Now.Day).ToString & (11 + Now.Month).ToString Then
                     While True
                         motivo = utilitarios.funcoes.InputBox("Motivo do cancelamento?")
+                        ' Cancelling the prompt gives "" and gives up the cancellation.
+                        If motivo = "" Then Exit Sub
                         If motivo.Trim.Length < 15 Then
                             MsgBox("O motivo é obrigatório e deve ter no mínimo 15 caracteres")
                         Else

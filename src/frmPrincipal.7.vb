@@ -230,6 +230,7 @@ Partial Public Class frmPrincipal
             retornaObjEnum(.orig, i.prod.origem)
             .CST = nfe.TNFeInfNFeDetImpostoICMSICMS70CST.Item70
             .modBC = nfe.TNFeInfNFeDetImpostoICMSICMS70ModBC.Item0
+            .pRedBC = pRedBC
             .vBC = baseCalc
             .pICMS = valAliq
             .vICMS = valorICMS
@@ -252,6 +253,8 @@ Partial Public Class frmPrincipal
           With icms1101
             retornaObjEnum(.orig, i.prod.origem)
             .CSOSN = nfe.TNFeInfNFeDetImpostoICMSICMSSN101CSOSN.Item101
+            .pCredSN = aliqCredSN
+            .vCredICMSSN = vCredICMSSN
           End With
           objICMS.Item = icms1101
         Case "102", "103", "300", "400"
@@ -357,14 +360,13 @@ Partial Public Class frmPrincipal
         Case "01"
           Dim logPis As New nfe.TNFeInfNFeDetImpostoPISPISAliq
           logPis.CST = nfe.TNFeInfNFeDetImpostoPISPISAliqCST.Item01
-          ' vBC is reduced by vICMS, but vPIS uses the unreduced base. With total 100, basePis
-          ' 100, Pis 1.65 and vICMS 12.96, vBC is 87.04 and vPIS is 1.65.
+          ' vBC is reduced by vICMS, and vPIS is worked from that base. With total 100, basePis
+          ' 100, Pis 1.65 and vICMS 12.96, vBC is 87.04 and vPIS is 1.44.
           logPis.vBC = mformatNum((((i.precototal * i.prod.basePis) / 100) - vICMS), 2)
           logPis.pPIS = mformatNum(i.prod.Pis, 2)
-          logPis.vPIS = mformatNum((((i.precototal * i.prod.basePis) / 100) * i.prod.Pis / 100), 2)
-          ' The total goes through truncar while vPIS goes through mformatNum, so the two can
-          ' differ.
-          total += truncar((((i.precototal * i.prod.basePis) / 100) * i.prod.Pis / 100), 2)
+          logPis.vPIS = mformatNum(((((i.precototal * i.prod.basePis) / 100) - vICMS) * i.prod.Pis / 100), 2)
+          ' The total adds vPIS as written, rounded the same way.
+          total += Decimal.Parse(logPis.vPIS, Globalization.CultureInfo.InvariantCulture)
 
           objpis.Item = logPis
         Case "04"

@@ -27,12 +27,11 @@ Partial Public Class frmPrincipal
                     objCofinsAliq.vBC = BLL.funcoes.mformatNum(i.precototal * i.prod.baseCofins / 100 - valorICMS, 2)
                     objCofinsAliq.pCOFINS = BLL.funcoes.mformatNum(i.prod.cofins, 2)
 
-                    ' The value is worked from the full base, without the ICMS deduction used for
-                    ' vBC. For example, 100.00 * 100 / 100 * 7.6 / 100 gives 7.60.
-                    objCofinsAliq.vCOFINS = BLL.funcoes.mformatNum(i.precototal * i.prod.baseCofins / 100 * i.prod.cofins / 100, 2)
-                    ' The running total gets the value truncated to 2 decimals, so 7.6059 adds
-                    ' 7.60.
-                    total += BLL.funcoes.truncar(i.precototal * i.prod.baseCofins / 100 * i.prod.cofins / 100, 2)
+                    ' The value is worked from vBC, with the ICMS deduction. For example,
+                    ' 82.00 * 7.6 / 100 gives 6.23.
+                    objCofinsAliq.vCOFINS = BLL.funcoes.mformatNum((i.precototal * i.prod.baseCofins / 100 - valorICMS) * i.prod.cofins / 100, 2)
+                    ' The running total adds vCOFINS as written, rounded the same way.
+                    total += Decimal.Parse(objCofinsAliq.vCOFINS, Globalization.CultureInfo.InvariantCulture)
                     objcofins.Item = objCofinsAliq
 
                 Case "04"
@@ -124,9 +123,10 @@ Partial Public Class frmPrincipal
 
             Dim total, enviada, total_erro As Integer
 
-            ' Automatic sending is paused during manual sending. The Finally block turns it back
-            ' on even after an error.
+            ' Automatic sending is paused during manual sending, and the window takes no clicks
+            ' while it runs. The Finally block turns both back on even after an error.
             timerEnvio.Enabled = False
+            Me.Enabled = False
 
 
             For Each row As DataGridViewRow In dgvNfcePendentes.Rows
@@ -137,8 +137,12 @@ Partial Public Class frmPrincipal
                         Dim nota As NFCeType = nfBLL.selecionar(Types.NFe.filtroId.nfcId, CInt(row.Cells(1).Value), "")
 
                         ' Every selected receipt waits 10 seconds first, so sending 6 receipts
-                        ' takes at least a minute.
-                        Thread.Sleep(10000)
+                        ' takes at least a minute; the window keeps painting meanwhile.
+                        Dim espera = Stopwatch.StartNew()
+                        While espera.ElapsedMilliseconds < 10000
+                            Application.DoEvents()
+                            Thread.Sleep(50)
+                        End While
                         transmitirNFCe(nota, empresaGlobal, False)
 
                         ' The first receipt not left with status "S" stops the whole batch. An
@@ -165,6 +169,7 @@ Partial Public Class frmPrincipal
         Catch ex As Exception
             MsgBox("Erro ao enviar NFCe. Detalhes: " & ex.Message)
         Finally
+            Me.Enabled = True
             timerEnvio.Enabled = True
         End Try
 
@@ -328,6 +333,10 @@ Partial Public Class frmPrincipal
         Dim vbll As New BLL.VendaBLL
         Dim ebll As New BLL.EntregaBLL
         Try
+            ' Automatic sending is paused, and the window takes no clicks, while the receipts are
+            ' retransmitted.
+            timerEnvio.Enabled = False
+            Me.Enabled = False
             For Each row As DataGridViewRow In Me.dgvContingencia.Rows
                 If CBool(row.Cells(1).Value) = True Then
                     Dim nota As NFCeType = nfBLL.selecionar(filtroId.nfcId, CInt(row.Cells(0).Value), "")
@@ -358,8 +367,13 @@ Partial Public Class frmPrincipal
                         End If
 
 
-                        ' Each retransmission waits 5 seconds first.
-                        Thread.Sleep(5000)
+                        ' Each retransmission waits 5 seconds first; the window keeps painting
+                        ' meanwhile.
+                        Dim espera = Stopwatch.StartNew()
+                        While espera.ElapsedMilliseconds < 5000
+                            Application.DoEvents()
+                            Thread.Sleep(50)
+                        End While
                         transmitirNFCe(nota, empresaGlobal, False)
                         If nota.statusEnvio = "N" Then
                             If nota.informacoes.Contains("Duplicidade") Then
@@ -375,6 +389,9 @@ Partial Public Class frmPrincipal
 
         Catch ex As Exception
             MsgBox("Erro ao reassinar documentos. Detalhes: " & ex.Message, MsgBoxStyle.Critical)
+        Finally
+            Me.Enabled = True
+            timerEnvio.Enabled = True
         End Try
     End Sub
 

@@ -59,8 +59,8 @@ Partial Public Class frmPrincipal
                         Exit Sub
                     End If
                     ' When no resend is wanted, or the environment is "2", the file is only signed
-                    ' locally. It is saved with receipt "00000" and listed as signed without being
-                    ' sent.
+                    ' locally. Once signed, it is saved with receipt "00000" and listed as signed
+                    ' without being sent.
                     If apagaArquivoReducaoZAno And configGlobal.tpAmbNFCe <> "2" Then
 
                         ' A blank path or a missing file skips the item, and nothing is saved for
@@ -77,11 +77,12 @@ Partial Public Class frmPrincipal
                             End If
                         End If
                     Else
-                        AssinarArquivoPafEcfReducaoZ(ecfimprimir, empresaGlobal)
-                        ecfimprimir.ReciboEnvioSefaz = "00000"
-                        bllEcfI.SalvarECFImprimirAssinado(ecfimprimir)
-                        DataGridPafECF.Rows.Add(New Object() {ecfimprimir.IdRespostaBlocoX, "0000", "ReduçãoZ", ecfimprimir.DataMovimentoReducaoZ, "1", "Arquivo assinado."})
-                        showMessage("Arquivo ReducaoZ assinado.")
+                        If AssinarArquivoPafEcfReducaoZ(ecfimprimir, empresaGlobal) Then
+                            ecfimprimir.ReciboEnvioSefaz = "00000"
+                            bllEcfI.SalvarECFImprimirAssinado(ecfimprimir)
+                            DataGridPafECF.Rows.Add(New Object() {ecfimprimir.IdRespostaBlocoX, "0000", "ReduçãoZ", ecfimprimir.DataMovimentoReducaoZ, "1", "Arquivo assinado."})
+                            showMessage("Arquivo ReducaoZ assinado.")
+                        End If
                     End If
 
                     ' This runs after the branch above, so a "0" response is both signed locally
@@ -140,12 +141,13 @@ Partial Public Class frmPrincipal
                         End If
                     Else
 
-                        AssinarArquivoPafEcfEstoqueMensal(estoqueM, empresaGlobal)
-                        ' Stock records get receipt "000", not the "00000" used for Z reductions.
-                        estoqueM.ReciboEnvioSefaz = "000"
-                        bllE.SalvarEstoqueMensalAssinado(estoqueM)
-                        DataGridPafECF.Rows.Add(New Object() {estoqueM.IdEstoqueMensal, "0000", "Estoque", estoqueM.Mes & "/" & estoqueM.Ano, "1", "Arquivo assinado."})
-                        showMessage("Arquivo Estoque assinado.")
+                        If AssinarArquivoPafEcfEstoqueMensal(estoqueM, empresaGlobal) Then
+                            ' Stock records get receipt "000", not the "00000" used for Z reductions.
+                            estoqueM.ReciboEnvioSefaz = "000"
+                            bllE.SalvarEstoqueMensalAssinado(estoqueM)
+                            DataGridPafECF.Rows.Add(New Object() {estoqueM.IdEstoqueMensal, "0000", "Estoque", estoqueM.Mes & "/" & estoqueM.Ano, "1", "Arquivo assinado."})
+                            showMessage("Arquivo Estoque assinado.")
+                        End If
                     End If
 
                     If buscarQtd200 Then
@@ -315,10 +317,8 @@ Partial Public Class frmPrincipal
                         Microsoft.VisualBasic.Right(New String("0", 9) & inut.nroInicio, 9) & Microsoft.VisualBasic.Right(New String("0", 9) & inut.nroFinal, 9) & """>" & "<tpAmb>" & configGlobal.tpAmbNFCe & "</tpAmb>" &
                         "<xServ>INUTILIZAR</xServ><cUF>" & CODUF(empresaGlobal.estado) & "</cUF>" & "<ano>" &
                         Format(Now(), "yy") & "</ano> " & "<CNPJ>" & IIf(cnpjInutilizacaoSelecionado = empresaGlobal.cnpj, empresaGlobal.cnpj, lojaglobal.CNPJAUX) & "</CNPJ>" &
-                        "<mod>65</mod>" & "<serie>" & IIf(cnpjInutilizacaoSelecionado = empresaGlobal.cnpj, empresaGlobal.serieNFCe, empresaGlobal.serieNFCeAux) & "</serie>" & "<nNFIni>" & inut.nroInicio & "</nNFIni>" & "<nNFFin>" & inut.nroFinal & "</nNFFin>" & "<xJust>I" & inut.justificativa & "</xJust>" & "</infInut>" & "</inutNFe>"
-                                ' The justification goes into the XML text without escaping, so a
-                                ' "<" or "&" in it makes LoadXml throw and ends the run in the
-                                ' Catch.
+                        "<mod>65</mod>" & "<serie>" & IIf(cnpjInutilizacaoSelecionado = empresaGlobal.cnpj, empresaGlobal.serieNFCe, empresaGlobal.serieNFCeAux) & "</serie>" & "<nNFIni>" & inut.nroInicio & "</nNFIni>" & "<nNFFin>" & inut.nroFinal & "</nNFFin>" & "<xJust>" & System.Security.SecurityElement.Escape(inut.justificativa) & "</xJust>" & "</infInut>" & "</inutNFe>"
+                                ' The justification is escaped, so a "<" or "&" in it stays text.
                                 doc.LoadXml(txtxml)
 
                                 'gravar xml para assinar

@@ -61,10 +61,11 @@ Public Class frmrelatorioXML
                 nfce = nfeBLL.selecionar(filtroId.chave, 0, namearq)
                 If Path.GetExtension(_xml).ToUpper = ".XML" Then
                     xttNFE.Load(_xml)
-                    ' The emission date is parsed and formatted in the current culture, and only
-                    ' its first ten characters are kept.
-                    Dim _data As String = Mid(CDate(xttNFE.GetElementsByTagName("dhEmi").Item(0).InnerText).ToString, 1, 10)
-                    If xttNFE.GetElementsByTagName("mod").Item(0).InnerText = "65" Then
+                    ' Files without a model, such as event files, are skipped.
+                    If xttNFE.GetElementsByTagName("mod").Item(0)?.InnerText = "65" Then
+                        ' The emission date is parsed and formatted in the current culture, and
+                        ' only its first ten characters are kept.
+                        Dim _data As String = Mid(CDate(xttNFE.GetElementsByTagName("dhEmi").Item(0).InnerText).ToString, 1, 10)
                         Dim _valor As String = xttNFE.GetElementsByTagName("vNF").Item(0).InnerText
                         Dim _serie As String = xttNFE.GetElementsByTagName("serie").Item(0).InnerText
                         Dim _coo As String = xttNFE.GetElementsByTagName("nNF").Item(0).InnerText
@@ -191,14 +192,13 @@ Public Class frmrelatorioXML
                 Dim itens As New List(Of itemType)
                 Dim xml As New NFCeType
                 Dim formpgtoList As New List(Of pgtoCupom)
-                Dim formpgto As New pgtoCupom
                 ' Progress -2 sets the bar's maximum to the file count, and this runs once per
                 ' file.
                 backgroundThread.ReportProgress(-2, xmls.Count)
 
                 If Path.GetExtension(arqxml).ToUpper = ".XML" Then
                     xttNFE.Load(arqxml)
-                    If xttNFE.GetElementsByTagName("mod").Item(0).InnerText = "65" Then
+                    If xttNFE.GetElementsByTagName("mod").Item(0)?.InnerText = "65" Then
                         ' The contingency entry time dhCont is used as the sale date when it is
                         ' present. Otherwise dhEmi is used.
                         If xttNFE.GetElementsByTagName("dhCont").Count > 0 Then
@@ -223,9 +223,9 @@ Public Class frmrelatorioXML
                         xml.xml = xmlbyte
                         For Each linha In xttNFE.GetElementsByTagName("prod")
                             Dim item As New itemType
-                            ' Only items whose product code is above zero get their fields filled,
-                            ' but every prod element still adds an item.
-                            If linha.GetElementsByTagName("cProd").Item(0).InnerText > 0 Then
+                            ' Only items whose product code is above zero, or not a number, get
+                            ' their fields filled, but every prod element still adds an item.
+                            If Not IsNumeric(linha.GetElementsByTagName("cProd").Item(0).InnerText) OrElse linha.GetElementsByTagName("cProd").Item(0).InnerText > 0 Then
                                 item.prod.codigo = linha.GetElementsByTagName("cProd").Item(0).InnerText
                                 item.qtd = Replace(linha.GetElementsByTagName("qCom").Item(0).InnerText, ".", ",")
                                 item.valorreal = Replace(linha.GetElementsByTagName("vUnCom").Item(0).InnerText, ".", ",")
@@ -234,7 +234,9 @@ Public Class frmrelatorioXML
                             itens.Add(item)
 
                         Next
-                        For Each linha In xttNFE.GetElementsByTagName("pag")
+                        ' One payment for each detPag of the pag group.
+                        For Each linha In xttNFE.GetElementsByTagName("detPag")
+                            Dim formpgto As New pgtoCupom
                             If linha.GetElementsByTagName("tPag").Item(0).InnerText > 0 Then
                                 formpgto.nome = linha.GetElementsByTagName("tPag").Item(0).InnerText
                                 formpgto.valor = Replace(linha.GetElementsByTagName("vPag").Item(0).InnerText, ".", ",")
@@ -316,7 +318,11 @@ Public Class frmrelatorioXML
     End Sub
 
     Private Sub backXML_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles backXML.RunWorkerCompleted
-        MsgBox("Concluido!", MsgBoxStyle.Information)
+        If e.Error IsNot Nothing Then
+            MsgBox("Erro ao corrigir XMLs. Detalhes: " & e.Error.Message, MsgBoxStyle.Critical)
+        Else
+            MsgBox("Concluido!", MsgBoxStyle.Information)
+        End If
         ' The bar is reset only after the modal message is closed.
         progressbar.Value = 0
     End Sub

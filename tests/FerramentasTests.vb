@@ -72,34 +72,37 @@ Public Class FerramentasTests
         Assert.Equal({"Xmls exportados com sucesso", "Deseja encaminhar Xmls por email?"}, exportar())
         Campo(tela, "separaporpasta").Checked = False
         Campo(tela, "separaCnpj").Checked = True
-        Assert.StartsWith("Erro ao exportar arquivos.", exportar().Single())
+        Assert.Equal({"Xmls exportados com sucesso", "Deseja encaminhar Xmls por email?"}, exportar())
         Dim nome = $"xmls_{Today.Day}-{Today.Month}-{Today.Year}_{Today.Day}-{Today.Month}-{Today.Year}"
         Dim dia = $"{nome}/1/{Today.Day}-{Today.Month}-{Today.Year}/", mes = $"{nome}/11222333000181/{Today.Month}-{Today.Year}/"
         Assert.Equal({$"{dia}CHAVE1.xml", $"{dia}CHAVE2.xml", $"{dia}canceladas/CANC-CHAVE3.xml", $"{dia}canceladas/CHAVE3.xml",
                       $"{mes}CHAVE1.xml", $"{mes}CHAVE2.xml", $"{mes}canceladas/CANC-CHAVE3.xml", $"{mes}canceladas/CHAVE3.xml"}.Prepend($"{nome}.zip"),
                      Directory.GetFiles(pasta, "*", SearchOption.AllDirectories).Select(Function(f) f.Substring(pasta.Length + 1)).OrderBy(Function(f) f, StringComparer.Ordinal))
         Using zip = IO.Compression.ZipFile.OpenRead(Path.Combine(pasta, nome & ".zip"))
-            Assert.Equal(4, zip.Entries.Count)
+            Assert.Equal(8, zip.Entries.Count)
         End Using
     End Sub
 
     <Fact>
     Public Sub ConferirListaOsNumerosAusentesComARespostaDaSefazECorrigirOsInutiliza()
-        Banco.Sql("UPDATE nfce SET numnfce = idnfce, serienfce = 1, statusenvio = IF(idnfce = 2, 'N', 'S'); UPDATE nfce SET numnfce = 5 WHERE idnfce = 3")
+        ' Série diferente da padrão (1) e período de dois meses: a nota 1 é do mês anterior.
+        Banco.Sql("UPDATE nfce SET numnfce = idnfce, serienfce = 2, statusenvio = IF(idnfce = 2, 'N', 'S'); UPDATE nfce SET numnfce = 5 WHERE idnfce = 3; " &
+                  "UPDATE nfce SET data = data - INTERVAL 1 MONTH WHERE idnfce = 1")
         Directory.CreateDirectory(DiretorioAplicativo() & "/NFCE/INUTILIZACAO")
         Dim tela As New frmConferenciaXml(frmConferenciaXml.layout.numeroAusente)
         Clicar(tela, "frmConferenciaXml_Load")
-        Campo(tela, "txtDataInicial").Text = hoje
+        Campo(tela, "txtDataInicial").Text = Today.AddMonths(-1).ToString("dd/MM/yyyy")
         Campo(tela, "txtDataFinal").Text = hoje
-        Campo(tela, "cmbNroSerie").Text = "1"
+        Campo(tela, "cmbNroSerie").Text = "2"
         Assert.Empty(Clicar(tela, "btnConferir_Click"))
         Dim linhas = CType(Campo(tela, "dgvNfceFaltante"), DataGridView).Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).
             Select(Function(r) String.Join(" ", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value))).ToList()
         Dim rejeicao = "Rejeição: NF-e não consta na base de dados da SEFAZ"
-        Assert.Equal({$"2 False 2 {tela.gerarChave(2, Today, "1")} {rejeicao}", $"0 False 3 {tela.gerarChave(3, Today, "1")} {rejeicao}",
-                      $"0 False 4 {tela.gerarChave(4, Today, "1")} {rejeicao}"}, linhas)
+        Assert.Equal({$"2 False 2 {tela.gerarChave(2, Today, "2")} {rejeicao}", $"0 False 3 {tela.gerarChave(3, Today, "2")} {rejeicao}",
+                      $"0 False 4 {tela.gerarChave(4, Today, "2")} {rejeicao}"}, linhas)
         Assert.Equal({"Inutilizações Completadas!"}, Clicar(tela, "btnCorrigir_Click"))
         Assert.Equal("2 2,3 3,4 4", Banco.Sql("SELECT GROUP_CONCAT(CONCAT(nroinicio, ' ', nrofinal)) FROM nfce_inutilizacao WHERE protocolo <> ''"))
+        Assert.Contains("<serie>2</serie>", File.ReadAllText(DiretorioAplicativo() & "/NFCE/INUTILIZACAO/NFCE_INUT-2-2.XML"))
     End Sub
 
     <Fact>
@@ -141,6 +144,7 @@ Public Class FerramentasTests
         Banco.Sql($"UPDATE nfce SET chave = '{Chave(1)}', statusenvio = 'S' WHERE idnfce = 1")
         File.WriteAllText(Path.Combine(pasta, Chave(1) & ".xml"), NotaXml(Chave(1), 1, "20.50", "00:15.00", "60:5.50"))
         File.WriteAllText(Path.Combine(pasta, Chave(2) & ".xml"), NotaXml(Chave(2), 2, "31.00", "00:25.00", "40:6.00"))
+        File.WriteAllText(Path.Combine(pasta, "CANC-" & Chave(2) & ".xml"), $"<procEventoNFe><evento><infEvento><chNFe>{Chave(2)}</chNFe><tpEvento>110111</tpEvento></infEvento></evento></procEventoNFe>")
         Directory.CreateDirectory("C:/taltatix")
         Dim tela As New frmrelatorioXML
         Campo(tela, "txtCaminho").Text = pasta
@@ -157,15 +161,20 @@ Public Class FerramentasTests
     <Fact>
     Public Sub CorrigirXmlVendasRegravaAVendaDaNotaEIncluiANotaQueFalta()
         Banco.Sql($"UPDATE nfce SET chave = '{Chave(1)}' WHERE idnfce = 1; UPDATE venda SET valor = 0 WHERE idudata = 1")
-        File.WriteAllText(Path.Combine(pasta, "a.xml"), NotaXml(Chave(1), 1, "20.50", "00:15.00", "60:5.50"))
+        ' Código de produto com letra e dois pagamentos.
+        File.WriteAllText(Path.Combine(pasta, "a.xml"), NotaXml(Chave(1), 1, "20.50", "00:15.00", "60:5.50").Replace("<cProd>2</cProd>", "<cProd>A2</cProd>").
+                          Replace("<detPag><tPag>01</tPag><vPag>20.50</vPag></detPag>", "<detPag><tPag>01</tPag><vPag>10.50</vPag></detPag><detPag><tPag>03</tPag><vPag>10.00</vPag></detPag>"))
         File.WriteAllText(Path.Combine(pasta, "b.xml"), NotaXml(Chave(9), 9, "7.00", "40:7.00"))
         Dim tela As New frmrelatorioXML
         Campo(tela, "txtCaminho").Text = pasta
         Campo(tela, "chkInsereXML").Checked = True
         Clicar(tela, "backXML_DoWork", args:={Campo(tela, "backXML"), New System.ComponentModel.DoWorkEventArgs(Nothing)})
-        Assert.Equal("20.50 1:15.00,2:5.50 01:20.50", Banco.Sql("SELECT v.valor, (SELECT GROUP_CONCAT(CONCAT(codigo, ':', valor)) FROM venda_item WHERE idudata = 1), " &
+        Assert.Equal("20.50 1:15.00,A2:5.50 01:10.50,03:10.00", Banco.Sql("SELECT v.valor, (SELECT GROUP_CONCAT(CONCAT(codigo, ':', valor)) FROM venda_item WHERE idudata = 1), " &
                                                            "(SELECT GROUP_CONCAT(CONCAT(nome, ':', valor)) FROM venda_pgto WHERE idudata = 1) FROM venda v WHERE v.idudata = 1").Replace(vbTab, " "))
         Assert.Equal("9 7.00 S 7.00", Banco.Sql("SELECT n.numnfce, n.valor, n.statusenvio, v.valor FROM nfce n JOIN venda v ON v.idudata = n.idudata WHERE n.chave = '" & Chave(9) & "'").Replace(vbTab, " "))
+        ' Um erro do trabalho não termina em "Concluido!".
+        Assert.Equal({"Erro ao corrigir XMLs. Detalhes: xml mal formado"},
+                     Clicar(tela, "backXML_RunWorkerCompleted", args:={Nothing, New System.ComponentModel.RunWorkerCompletedEventArgs(Nothing, New Xml.XmlException("xml mal formado"), False)}))
     End Sub
 
     <Fact>
@@ -188,14 +197,28 @@ Public Class FerramentasTests
         Dim tela As New FrmTrocaCNPJ(empresa)
         Campo(tela, "txtSerie").Text = "3"
         Assert.Equal({"Favor preencher os campos corretamente e Anexar o arquivo!"}, Clicar(tela, "btnPesquisar_Click"))
-        Campo(tela, "txtNumero").Text = "1"
+        Campo(tela, "txtNumero").Text = "um"
         Campo(tela, "lblArquivo").Text = documento
+        Assert.Equal({"Favor preencher os campos corretamente e Anexar o arquivo!"}, Clicar(tela, "btnPesquisar_Click"))
+        Campo(tela, "txtNumero").Text = "1"
         Assert.Empty(Clicar(tela, "btnPesquisar_Click"))
         Assert.True(FrmTrocaCNPJ.Feito)
         Assert.Equal("3 1 S Novo CNPJ 3 1", Banco.Sql("SELECT t.serie, t.numnfce, t.feito, t.arquivo, e.serienfce, e.numnfce FROM troca_cnpj t, empresa e WHERE t.id = 2").Replace(vbTab, " "))
         Dim anexos As New FrmAnexos
         Clicar(anexos, "FrmAnexos_Load")
-        Assert.Equal({"1 1 S", "3 1 S"}, CType(Campo(anexos, "DgvAnexos"), DataGridView).Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).
+        Dim grade = CType(Campo(anexos, "DgvAnexos"), DataGridView)
+        Assert.Equal({"1 1 S", "3 1 S"}, grade.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).
                      Select(Function(r) $"{r.Cells(1).Value} {r.Cells(2).Value} {r.Cells(4).Value}"))
+        ' Os dois anexos .txt abertos em seguida ficam cada um no seu arquivo (sem visualizador aqui, Process.Start falha depois de gravar).
+        Dim antes = Directory.GetFiles(Path.GetTempPath(), "*.txt")
+        For Each linha In {0, 1}
+            grade.Rows(linha).Selected = True
+            Try
+                Clicar(anexos, "btnVisualizar_Click")
+            Catch ex As System.ComponentModel.Win32Exception
+            End Try
+        Next
+        Assert.Equal({"Declaracao do contador: troca de CNPJ concluida.", "Novo CNPJ"},
+                     Directory.GetFiles(Path.GetTempPath(), "*.txt").Except(antes).Select(Function(f) File.ReadAllText(f)).OrderBy(Function(t) t))
     End Sub
 End Class

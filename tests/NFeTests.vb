@@ -43,11 +43,15 @@ Public Class NFeTests
 
     <Theory>
     <InlineData("00", "01", "<ICMS><ICMS00><orig>0</orig><CST>00</CST><modBC>0</modBC><vBC>72.00</vBC><pICMS>18.00</pICMS><vICMS>12.96</vICMS></ICMS00></ICMS>" &
-        "<PIS><PISAliq><CST>01</CST><vBC>87.04</vBC><pPIS>1.65</pPIS><vPIS>1.65</vPIS></PISAliq></PIS>" &
-        "<COFINS><COFINSAliq><CST>01</CST><vBC>87.04</vBC><pCOFINS>7.60</pCOFINS><vCOFINS>7.60</vCOFINS></COFINSAliq></COFINS>")>
+        "<PIS><PISAliq><CST>01</CST><vBC>87.04</vBC><pPIS>1.65</pPIS><vPIS>1.44</vPIS></PISAliq></PIS>" &
+        "<COFINS><COFINSAliq><CST>01</CST><vBC>87.04</vBC><pCOFINS>7.60</pCOFINS><vCOFINS>6.62</vCOFINS></COFINSAliq></COFINS>")>
+    <InlineData("70", "04", "<ICMS><ICMS70><orig>0</orig><CST>70</CST><modBC>0</modBC><pRedBC>20.00</pRedBC><vBC>72.00</vBC><pICMS>18.00</pICMS><vICMS>12.96</vICMS>" &
+        "<modBCST>4</modBCST><vBCST>0.00</vBCST><pICMSST>0.00</pICMSST><vICMSST>0.00</vICMSST></ICMS70></ICMS><PIS><PISNT><CST>04</CST></PISNT></PIS><COFINS><COFINSNT><CST>04</CST></COFINSNT></COFINS>")>
+    <InlineData("101", "07", "<ICMS><ICMSSN101><orig>0</orig><CSOSN>101</CSOSN><pCredSN>2.50</pCredSN><vCredICMSSN>2.50</vCredICMSSN></ICMSSN101></ICMS>")>
     <InlineData("40", "04", "<ICMS><ICMS40><orig>0</orig><CST>40</CST></ICMS40></ICMS><PIS><PISNT><CST>04</CST></PISNT></PIS><COFINS><COFINSNT><CST>04</CST></COFINSNT></COFINS>")>
     <InlineData("102", "07", "<ICMS><ICMSSN102><orig>0</orig><CSOSN>102</CSOSN></ICMSSN102></ICMS>")>
     Public Sub ImpostosDoItemConformeCst(cst As String, cstPisCofins As String, esperado As String)
+        empresa.aliqCalcCredSn = 2.5D
         Dim item As New itemType With {.precototal = 100, .prod = New produtoType With {.cstTributacao = cst, .aliqIcms = 18, .baseIcms = 80,
             .cstTributacaoPis = cstPisCofins, .Pis = 1.65D, .basePis = 100, .cstTributacaoCofins = cstPisCofins, .cofins = 7.6D, .baseCofins = 100}}
         Dim imposto As New TNFeInfNFeDetImposto With {.ICMS = New TNFeInfNFeDetImpostoICMS}
@@ -63,7 +67,7 @@ Public Class NFeTests
         Dim doc As New XmlDocument
         doc.Load(arquivo)
         Assert.Equal(esperado, doc.GetElementsByTagName("imposto")(0).InnerXml.Replace(" xmlns=""http://www.portalfiscal.inf.br/nfe""", ""))
-        Assert.Equal(If(cstPisCofins = "01", 1.65D, 0D), argsPis(2))
+        Assert.Equal(If(cstPisCofins = "01", 1.44D, 0D), argsPis(2))
     End Sub
 
     <Fact>

@@ -82,4 +82,13 @@ Public Class PafEcfTests
         Assert.Contains("<Signature", File.ReadAllText(Banco.Sql("SELECT arquivo FROM ecfimprimir")))
         Assert.Equal(grade, Tick(form))
     End Sub
+
+    <Fact>
+    Public Sub NoAmbiente2ArquivoAusenteNaoFicaAssinado()
+        Programa("2")
+        File.Delete(Banco.Sql("SELECT arquivo FROM ecfimprimir"))
+        File.Delete(Banco.Sql("SELECT arquivo FROM estoquemensal"))
+        Assert.Empty(Tick(form))
+        Assert.Equal("", Banco.Sql("SELECT CONCAT(e.reciboenviosefaz, m.reciboenviosefaz) FROM ecfimprimir e, estoquemensal m"))
+    End Sub
 End Class

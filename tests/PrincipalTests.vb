@@ -53,6 +53,18 @@ Public Class PrincipalTests
         Chamar("timerEnvio_Tick", Nothing, EventArgs.Empty)
     End Sub
 
+    ''' <summary>Clica no botão contando, em segundos desde o clique, cada batida de um timer da janela.</summary>
+    Private Function ClicarMedindo(metodo As String, batidas As List(Of Double)) As List(Of String)
+        Dim inicio = Now, relogio As New System.Windows.Forms.Timer With {.Interval = 200}
+        AddHandler relogio.Tick, Sub() batidas.Add((Now - inicio).TotalSeconds)
+        relogio.Start()
+        Try
+            Return Telas.Clicar(form, metodo)
+        Finally
+            relogio.Stop()
+        End Try
+    End Function
+
     ''' <summary>Lista a aba e clica na linha da nota, como o usuário antes de um botão da aba.</summary>
     Private Sub Selecionar(carrega As String, grade As String, coluna As Integer, valor As String)
         Chamar(carrega)
@@ -79,7 +91,10 @@ Public Class PrincipalTests
         Dim primeiro = Banco.Sql("SELECT numnfce FROM empresa")
         Tick()
         Assert.Equal("S S", Banco.Sql("SELECT statusenvio, impresso FROM nfce WHERE idnfce = 1").Replace(vbTab, " "))
+        ' Consulta do recibo antes de o lote ficar pronto (105, sem infProt): a nota sai pela consulta da chave.
+        Modulo("configGlobal").tempEsperaCnsultNfce = 0
         Tick()
+        Assert.Equal("S 15", Banco.Sql("SELECT statusenvio, LENGTH(protocolo) FROM nfce WHERE idnfce = 2").Replace(vbTab, " "))
         Tick()
         Dim nota = New NFCeBLL(Modulo("empresaGlobal")).selecionar(filtroId.nfcId, 1)
         Assert.Equal({primeiro, "1"}, {nota.numNfce.ToString, Mid(nota.chave, 35, 1)})
@@ -119,6 +134,8 @@ Public Class PrincipalTests
         Selecionar("carregaNFCeTransmitidas", "dgvNfceTransmitidas", 0, "1")
         Assert.Equal({"Senha Restrita", "Senha inválida"}, Telas.Clicar(form, "btnCancelarNFCe_Click", {"1234"}))
         Dim senha = (20 + Now.Day).ToString & (11 + Now.Month).ToString
+        Assert.Equal({"Senha Restrita", "Motivo do cancelamento?"}, Telas.Clicar(form, "btnCancelarNFCe_Click", {senha, "", "Cliente desistiu da compra"}))
+        Assert.Equal("", Banco.Sql("SELECT statuscancelamento FROM nfce WHERE idnfce = 1"))
         Dim vistas = Telas.Clicar(form, "btnCancelarNFCe_Click", {senha, "curto", "Cliente desistiu da compra"})
         Assert.Contains("O motivo é obrigatório e deve ter no mínimo 15 caracteres", vistas)
         Assert.Equal("NFCe Cancelado com sucesso!", vistas.Last())
@@ -186,10 +203,24 @@ Public Class PrincipalTests
     Public Sub PendentesEnviaAsMarcadasERemoveAsListadas()
         Chamar("carregaNfcePendentes")
         CType(Campo("dgvNfcePendentes"), DataGridView).Rows(0).Cells(0).Value = True
-        Assert.Equal({"Total Selecionado para envio: 1" & vbNewLine & " Total Enviado: 1" & vbNewLine & " Total Erro: 0"}, Telas.Clicar(form, "btnEnviarNFce_Click"))
+        Dim batidas As New List(Of Double)
+        Assert.Equal({"Total Selecionado para envio: 1" & vbNewLine & " Total Enviado: 1" & vbNewLine & " Total Erro: 0"}, ClicarMedindo("btnEnviarNFce_Click", batidas))
+        ' A espera de 10 s antes do envio não trava a janela.
+        Assert.Contains(batidas, Function(s) s < 5)
         Assert.Equal("1", Banco.Sql("SELECT idnfce FROM nfce WHERE protocolo <> ''"))
         Assert.Equal({"2 NFCe's Removidas com Sucesso!"}, Telas.Clicar(form, "btnRemover_Click"))
         Assert.Equal("1", Banco.Sql("SELECT GROUP_CONCAT(idnfce) FROM nfce"))
+    End Sub
+
+    <Fact>
+    Public Sub CorrigirRetransmiteAMarcadaDaContingenciaSemTravarAJanela()
+        Banco.Sql("UPDATE nfce SET statusenvio = 'N' WHERE idnfce = 2")
+        Chamar("carregaEmContigencias")
+        CType(Campo("dgvContingencia"), DataGridView).Rows(0).Cells(1).Value = True
+        Dim batidas As New List(Of Double)
+        Assert.Equal({"Operação concluida com sucesso."}, ClicarMedindo("btnCorrigir_Click", batidas))
+        Assert.Contains(batidas, Function(s) s < 3)
+        Assert.Equal("S 15", Banco.Sql("SELECT statusenvio, LENGTH(protocolo) FROM nfce WHERE idnfce = 2").Replace(vbTab, " "))
     End Sub
 
     <Fact>

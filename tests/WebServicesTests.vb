@@ -50,8 +50,10 @@ Public Class WebServicesTests
         File.WriteAllText(arq, "<inutNFe><infInut Id=""ID1"" /></inutNFe>")
         Assert.False(assinar.Assinar(arq, "infNFe"))
         Assert.Equal(4, assinar.vResultado)
+        Assert.Equal("<inutNFe><infInut Id=""ID1"" /></inutNFe>", File.ReadAllText(arq))
         File.WriteAllText(arq, "<enviNFe><NFe><infNFe Id=""NFe1"" /></NFe><NFe><infNFe Id=""NFe2"" /></NFe></enviNFe>")
         Assert.False(assinar.Assinar(arq, "infNFe"))
         Assert.Equal(5, assinar.vResultado)
+        Assert.Contains("NFe2", File.ReadAllText(arq))
     End Sub
 End Class
