@@ -138,11 +138,7 @@ Partial Public Class frmPrincipal
 
                         ' Every selected receipt waits 10 seconds first, so sending 6 receipts
                         ' takes at least a minute; the window keeps painting meanwhile.
-                        Dim espera = Stopwatch.StartNew()
-                        While espera.ElapsedMilliseconds < 10000
-                            Application.DoEvents()
-                            Thread.Sleep(50)
-                        End While
+                        esperarSemTravar(10000)
                         transmitirNFCe(nota, empresaGlobal, False)
 
                         ' The first receipt not left with status "S" stops the whole batch. An
@@ -176,6 +172,17 @@ Partial Public Class frmPrincipal
     End Sub
 
 
+
+    ''' <summary>
+    ''' Waits the given time on the UI thread while still handling the window's messages.
+    ''' </summary>
+    Private Sub esperarSemTravar(milissegundos As Integer)
+        Dim espera = Stopwatch.StartNew()
+        While espera.ElapsedMilliseconds < milissegundos
+            Application.DoEvents()
+            Thread.Sleep(50)
+        End While
+    End Sub
 
     Private Sub btnInutilizar_Click(sender As Object, e As EventArgs) Handles btnInutilizar.Click
         ' The CNPJ is read here on the UI thread before the worker starts. A combo box with no
@@ -369,11 +376,7 @@ Partial Public Class frmPrincipal
 
                         ' Each retransmission waits 5 seconds first; the window keeps painting
                         ' meanwhile.
-                        Dim espera = Stopwatch.StartNew()
-                        While espera.ElapsedMilliseconds < 5000
-                            Application.DoEvents()
-                            Thread.Sleep(50)
-                        End While
+                        esperarSemTravar(5000)
                         transmitirNFCe(nota, empresaGlobal, False)
                         If nota.statusEnvio = "N" Then
                             If nota.informacoes.Contains("Duplicidade") Then
