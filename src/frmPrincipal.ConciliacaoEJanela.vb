@@ -9,9 +9,6 @@ Imports Types.NFe
 Partial Public Class frmPrincipal
     Inherits System.Windows.Forms.Form
 
-    'Vars
-    'Procedures
-
     Public Sub conciliaContingencia()
         Dim indSinc As Integer
         Dim nfces As New List(Of NFCeType)

@@ -1,13 +1,9 @@
-#Region "Imports"
-
 Imports System.Data.SqlClient
 Imports System.Drawing.Printing
 Imports BLL
 Imports System.Math
 Imports System.Security.Cryptography.X509Certificates
 Imports System.Security.Cryptography
-
-#End Region
 
 Partial Public Class frmPrincipal
     Inherits System.Windows.Forms.Form

@@ -6,12 +6,6 @@ Imports System.Threading
 Partial Public Class frmPrincipal
     Inherits System.Windows.Forms.Form
 
-#Region "variaveis privadas"
-#End Region
-
-#Region "controles"
-#End Region
-
 #Region "Assinatura PAF-ECF Estoque Mensal"
     Private Sub TimerPafEcf_Tick(sender As Object, e As EventArgs) Handles TimerPafEcf.Tick
         ' The timer stays off while a tick runs, so MsgBox or slow network calls cannot start
