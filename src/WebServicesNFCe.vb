@@ -12,7 +12,7 @@ Imports Types
 ''' </summary>
 Public Class WebServicesNFCe
     Public certificado As X509Certificate2
-    Public ambiente As Integer = 2
+    Public ambiente As Integer = WebService.ServerEnvironment.Homologacao
 
     Private Const nsBlocoX As String = "http://webservices.sef.sc.gov.br/wsDfeSiv/"
     Private Shared servicos As List(Of WebService)

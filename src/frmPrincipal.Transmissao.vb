@@ -126,7 +126,7 @@ Partial Public Class frmPrincipal
                         .uCom = i.prod.unidade, .qCom = mformatNum(i.qtd, 4), .vUnCom = mformatNum(i.valorreal, 2), .vProd = mformatNum(i.precototal, 2),
                         .uTrib = i.prod.unidade, .qTrib = mformatNum(i.qtd, 4), .vUnTrib = mformatNum(i.valorreal, 2)}
                     ' In homologation the first item must carry this description.
-                    If nfce.tpAmbNfce = 2 And dets.Count = 0 Then det.prod.xProd = "NOTA FISCAL EMITIDA EM AMBIENTE DE HOMOLOGACAO - SEM VALOR FISCAL"
+                    If nfce.tpAmbNfce = WebService.ServerEnvironment.Homologacao And dets.Count = 0 Then det.prod.xProd = "NOTA FISCAL EMITIDA EM AMBIENTE DE HOMOLOGACAO - SEM VALOR FISCAL"
                     If desconto > 0 Then det.prod.vDesc = mformatNum(desconto, 2)
 
                     det.imposto = New nfe.TNFeInfNFeDetImposto With {.ICMS = New nfe.TNFeInfNFeDetImpostoICMS}
