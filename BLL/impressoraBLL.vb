@@ -28,12 +28,12 @@ Public Class impressoraBLL
     ''' Imprime a DANFE ou, com pdf, grava o PDF. Devolve False quando a impressora não existe ou
     ''' a impressão falha.
     ''' </summary>
-    Public Function imprimirDANF(nfce As NFCeType, empresa As empresaType, config As configType, url As String, urlSAT As String, pdf As Boolean) As Boolean
+    Public Function imprimirDANF(nfce As NFCeType, empresa As empresaType, config As configType, url As String, urlQrCode As String, pdf As Boolean) As Boolean
         Dim linhas = conteudo(nfce, empresa, False)
         linhas.Add(New Linha With {.Texto = "Consulte pela Chave de Acesso em", .Centro = True, .Negrito = True})
         linhas.Add(New Linha With {.Texto = url, .Centro = True, .Tamanho = 6})
         linhas.Add(New Linha With {.Texto = String.Join(" ", Enumerable.Range(0, 11).Select(Function(i) Mid(nfce.chave, i * 4 + 1, 4))), .Centro = True})
-        Dim qr = New QRCodeGenerator().CreateQrCode(New NFCeBLL(empresa).retornaSringQrCode(nfce, urlSAT, config), QRCodeGenerator.ECCLevel.M).ModuleMatrix
+        Dim qr = New QRCodeGenerator().CreateQrCode(New NFCeBLL(empresa).retornaSringQrCode(nfce, urlQrCode, config), QRCodeGenerator.ECCLevel.M).ModuleMatrix
         If pdf Then
             gravarPdf(linhas, qr, DiretorioAplicativo() & "\NFCE\PDF\" & nfce.chave & ".PDF")
             Return True

@@ -148,14 +148,12 @@ Partial Public Class frmPrincipal
 
     Private Function retornarStringQrCode(ByVal nfce As Types.NFe.NFCeType)
         Dim urlPar As String = ""
-        Dim documento As String
-        Dim bu = New BLL.NFCeBLL(empresaGlobal)
-        documento = nfce.docNfce
+        Dim bllNfce = New BLL.NFCeBLL(empresaGlobal)
 
         urlPar = WSNFCe.GetUrlServico(CODUF(empresaGlobal.estado), configGlobal.tpAmbNFCe, WebService.version.v400, WebService.service.ConsultaQrCode)
 
 
-        Return bu.retornaSringQrCode(nfce, urlPar, configGlobal)
+        Return bllNfce.retornaSringQrCode(nfce, urlPar, configGlobal)
 
 
     End Function
@@ -273,7 +271,6 @@ Partial Public Class frmPrincipal
 
 
                                 If Not empresaGlobal.emContingencia = "S" Then
-                                    Dim index As Integer = nfce.arquivo.LastIndexOf("\") + 2
 
                                     ' Outside contingency, an empty recibo is filled with the
                                     ' protocol number.
@@ -419,8 +416,7 @@ Partial Public Class frmPrincipal
             nfce.informacoes = motivo
 
             If xmlSinc IsNot Nothing Then
-                Dim bytesxml As Byte() = System.Text.Encoding.UTF8.GetBytes(xmlSinc.OuterXml.ToString())
-                nfce.xml = bytesxml
+                nfce.xml = System.Text.Encoding.UTF8.GetBytes(xmlSinc.OuterXml)
             End If
 
             nfBLL.atualizarNfce(nfce)

@@ -82,7 +82,7 @@ Partial Public Class frmPrincipal
   ''' throws, and it must run before escreve_pis, which reads that Item.
   ''' </summary>
   Private Function escreve_icms(i As itemType, objICMS As nfe.TNFeInfNFeDetImpostoICMS, desconto As Decimal, voutro As Decimal) As Boolean
-    Dim baseCalc, valAliq, aliqIcmsSt, valorICMS, baseCalcST, valorIcmsSt, pRedBC, pRedBCST, vICMSDeson, aliqSNIcms As String
+    Dim baseCalc, valAliq, aliqIcmsSt, valorICMS, baseCalcST, valorIcmsSt, pRedBC, pRedBCST, percMva, aliqSNIcms As String
 
     Try
 
@@ -134,10 +134,10 @@ Partial Public Class frmPrincipal
         pRedBCST = "0.00"
       End If
 
-      ' vICMSDeson holds the MVA and stays Nothing when iva_mva is 0. Every pMVAST assignment
+      ' percMva holds the MVA and stays Nothing when iva_mva is 0. Every pMVAST assignment
       ' below checks the same condition first.
       If i.prod.iva_mva > 0 Then
-        vICMSDeson = mformatNum(i.prod.iva_mva, 2)
+        percMva = mformatNum(i.prod.iva_mva, 2)
       End If
 
       aliqSNIcms = "0.00"
@@ -163,7 +163,7 @@ Partial Public Class frmPrincipal
           icms110.pICMS = valAliq
           icms110.vICMS = valorICMS
           If i.prod.iva_mva > 0 Then
-            icms110.pMVAST = vICMSDeson
+            icms110.pMVAST = percMva
           End If
           If i.prod.baseIcmsSt < 100 Then
             icms110.pRedBCST = mformatNum(100 - i.prod.baseIcmsSt, 2)
@@ -189,7 +189,7 @@ Partial Public Class frmPrincipal
           icms130.CST = nfe.TNFeInfNFeDetImpostoICMSICMS30CST.Item30
           icms130.modBCST = nfe.TNFeInfNFeDetImpostoICMSICMS30ModBCST.Item4
           If i.prod.iva_mva > 0 Then
-            icms130.pMVAST = vICMSDeson
+            icms130.pMVAST = percMva
           End If
           icms130.vBCST = baseCalcST
           icms130.pICMSST = aliqIcmsSt
@@ -235,7 +235,7 @@ Partial Public Class frmPrincipal
             .pICMS = valAliq
             .vICMS = valorICMS
             If i.prod.iva_mva > 0 Then
-              .pMVAST = vICMSDeson
+              .pMVAST = percMva
             End If
             .modBCST = nfe.TNFeInfNFeDetImpostoICMSICMS70ModBCST.Item4
             .vBCST = baseCalcST
@@ -269,7 +269,7 @@ Partial Public Class frmPrincipal
             .CSOSN = nfe.TNFeInfNFeDetImpostoICMSICMSSN201CSOSN.Item201
             .modBCST = nfe.TNFeInfNFeDetImpostoICMSICMSSN201ModBCST.Item5
             If i.prod.iva_mva > 0 Then
-              .pMVAST = vICMSDeson
+              .pMVAST = percMva
             End If
             .pRedBCST = pRedBCST
             .vBCST = baseCalcST
@@ -286,7 +286,7 @@ Partial Public Class frmPrincipal
             retornaObjEnum(.CSOSN, i.prod.cstTributacao)
             .modBCST = nfe.TNFeInfNFeDetImpostoICMSICMSSN202ModBCST.Item5
             If i.prod.iva_mva > 0 Then
-              .pMVAST = vICMSDeson
+              .pMVAST = percMva
             End If
             .pRedBCST = pRedBCST
             .vBCST = baseCalcST
@@ -317,7 +317,7 @@ Partial Public Class frmPrincipal
             .pICMS = valAliq
             .vICMS = valorICMS
             If i.prod.iva_mva > 0 Then
-              .pMVAST = vICMSDeson
+              .pMVAST = percMva
             End If
             If i.prod.baseIcmsSt < 100 Then
               .pRedBCST = pRedBCST
@@ -358,32 +358,32 @@ Partial Public Class frmPrincipal
 
       Select Case i.prod.cstTributacaoPis
         Case "01"
-          Dim logPis As New nfe.TNFeInfNFeDetImpostoPISPISAliq
-          logPis.CST = nfe.TNFeInfNFeDetImpostoPISPISAliqCST.Item01
+          Dim objPisAliq As New nfe.TNFeInfNFeDetImpostoPISPISAliq
+          objPisAliq.CST = nfe.TNFeInfNFeDetImpostoPISPISAliqCST.Item01
           ' vBC is reduced by vICMS, and vPIS is worked from that base. With total 100, basePis
           ' 100, Pis 1.65 and vICMS 12.96, vBC is 87.04 and vPIS is 1.44.
-          logPis.vBC = mformatNum((((i.precototal * i.prod.basePis) / 100) - vICMS), 2)
-          logPis.pPIS = mformatNum(i.prod.Pis, 2)
-          logPis.vPIS = mformatNum(((((i.precototal * i.prod.basePis) / 100) - vICMS) * i.prod.Pis / 100), 2)
+          objPisAliq.vBC = mformatNum((((i.precototal * i.prod.basePis) / 100) - vICMS), 2)
+          objPisAliq.pPIS = mformatNum(i.prod.Pis, 2)
+          objPisAliq.vPIS = mformatNum(((((i.precototal * i.prod.basePis) / 100) - vICMS) * i.prod.Pis / 100), 2)
           ' The total adds vPIS as written, rounded the same way.
-          total += Decimal.Parse(logPis.vPIS, Globalization.CultureInfo.InvariantCulture)
+          total += Decimal.Parse(objPisAliq.vPIS, Globalization.CultureInfo.InvariantCulture)
 
-          objpis.Item = logPis
+          objpis.Item = objPisAliq
         Case "04"
-          Dim logPis As New nfe.TNFeInfNFeDetImpostoPISPISNT
-          logPis.CST = nfe.TNFeInfNFeDetImpostoPISPISNTCST.Item04
-          objpis.Item = logPis
+          Dim objPisNT As New nfe.TNFeInfNFeDetImpostoPISPISNT
+          objPisNT.CST = nfe.TNFeInfNFeDetImpostoPISPISNTCST.Item04
+          objpis.Item = objPisNT
         Case "06"
-          Dim logPis As New nfe.TNFeInfNFeDetImpostoPISPISNT
-          logPis.CST = nfe.TNFeInfNFeDetImpostoPISPISNTCST.Item06
-          objpis.Item = logPis
+          Dim objPisNT As New nfe.TNFeInfNFeDetImpostoPISPISNT
+          objPisNT.CST = nfe.TNFeInfNFeDetImpostoPISPISNTCST.Item06
+          objpis.Item = objPisNT
         Case "99"
-          Dim logPis As New nfe.TNFeInfNFeDetImpostoPISPISOutr
-          logPis.CST = nfe.TNFeInfNFeDetImpostoPISPISOutrCST.Item99
-          logPis.vBC = "0.00"
-          logPis.pPIS = "0.00"
-          logPis.vPIS = "0.00"
-          objpis.Item = logPis
+          Dim objPisOutr As New nfe.TNFeInfNFeDetImpostoPISPISOutr
+          objPisOutr.CST = nfe.TNFeInfNFeDetImpostoPISPISOutrCST.Item99
+          objPisOutr.vBC = "0.00"
+          objPisOutr.pPIS = "0.00"
+          objPisOutr.vPIS = "0.00"
+          objpis.Item = objPisOutr
       End Select
 
 

@@ -117,10 +117,6 @@ Partial Public Class frmPrincipal
 
     Private Sub btnEnviarNFce_Click(sender As Object, e As EventArgs) Handles btnEnviarNFce.Click
         Try
-            Dim nfceBLL As New BLL.NFCeBLL(empresaGlobal)
-            Dim vbll As New BLL.VendaBLL
-            Dim ebll As New BLL.EntregaBLL
-
             Dim total, enviada, total_erro As Integer
 
             ' Automatic sending is paused during manual sending, and the window takes no clicks
@@ -291,10 +287,7 @@ Partial Public Class frmPrincipal
 
     Private Sub corrigirContingencia()
         Try
-            Dim vbll As New BLL.VendaBLL
-            Dim ebll As New BLL.EntregaBLL
-
-            Dim iSelecionadas = Me.dgvContingencia.Rows.Cast(Of Object)().Select(Function(i) DirectCast(i, DataGridViewRow)).Where(Function(i) i.Cells(1).Value).Select(Function(i) 1).ToList
+            Dim iSelecionadas = Me.dgvContingencia.Rows.Cast(Of DataGridViewRow)().Where(Function(i) i.Cells(1).Value).Select(Function(i) 1).ToList
 
             If iSelecionadas.Count > 0 Then
                 For Each row As DataGridViewRow In Me.dgvContingencia.Rows

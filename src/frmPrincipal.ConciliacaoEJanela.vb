@@ -235,7 +235,7 @@ Partial Public Class frmPrincipal
             End If
 
             xNfce = "<consStatServ xmlns=""http://www.portalfiscal.inf.br/nfe"" versao=""4.00"">" +
-                        "<tpAmb>" & configGlobal.tpAmbNFCe.ToString & "</tpAmb>" +
+                        "<tpAmb>" & configGlobal.tpAmbNFCe & "</tpAmb>" +
      "<cUF>" & CODUF(empresaGlobal.estado) & "</cUF>" +
      "<xServ>STATUS</xServ>" +
  "</consStatServ>"
@@ -246,7 +246,7 @@ Partial Public Class frmPrincipal
 
             If retornoDocument.GetElementsByTagName("xMotivo").Count > 0 Then
                 MsgBox("Retorno: " & retornoDocument.GetElementsByTagName("xMotivo")(0).InnerText, MsgBoxStyle.Information)
-                If retornoDocument.GetElementsByTagName("cStat")(0).InnerText.ToString = 107 Then
+                If retornoDocument.GetElementsByTagName("cStat")(0).InnerText = 107 Then
                     emOperacao = True
                 End If
             Else

@@ -24,7 +24,7 @@ Partial Public Class frmPrincipal
             ' other value selects homologation, so the two URLs always point at the same
             ' environment.
             Dim url = ModuleNFCe.WSNFCe.GetUrlServico(CODUF(empresaGlobal.estado), If(configGlobal.tpAmbNFCe = "1", WebService.ServerEnvironment.producao, WebService.ServerEnvironment.homologacao), WebService.version.v400, WebService.service.ConsultaNFCe)
-            Dim urlSAT = ModuleNFCe.WSNFCe.GetUrlServico(CODUF(empresaGlobal.estado), If(configGlobal.tpAmbNFCe = "1", WebService.ServerEnvironment.producao, WebService.ServerEnvironment.homologacao), WebService.version.v400, WebService.service.ConsultaQrCode)
+            Dim urlQrCode = ModuleNFCe.WSNFCe.GetUrlServico(CODUF(empresaGlobal.estado), If(configGlobal.tpAmbNFCe = "1", WebService.ServerEnvironment.producao, WebService.ServerEnvironment.homologacao), WebService.version.v400, WebService.service.ConsultaQrCode)
 
             If IsNothing(nfce.venda) Then
                 Dim bllVenda As New VendaBLL()
@@ -37,16 +37,14 @@ Partial Public Class frmPrincipal
                     Dim venda = bllVenda.selecionaVenda(Types.caixaType.filtroPesquisa.FILTRAR_PRE_VENDA_IDS, nfce.idNfce, False)
                     If venda.idudata > 0 Then
                         nfce.venda = venda
-                        nfce.idudata = CLng(venda.idudata)
+                        nfce.idudata = venda.idudata
                         nfce.tipopgto = venda.tipoPgtoVenda
                     Else
                         Dim entrega = entregaBll.selecionaEntrega(nfce.idNfce, Types.entregaType.filtroPesquisaIDS.ID_RET, False)
                         If entrega.identrega > 0 Then
                             nfce.venda = entrega
                             nfce.identrega = entrega.identrega
-                            ' The delivery is read as a PreVendaType to get its payment type, so
-                            ' entregaBll must return that type here.
-                            nfce.tipopgto = DirectCast(entrega, PreVendaType).tipopgtoVenda
+                            nfce.tipopgto = entrega.tipoPgtoVenda
                         Else
                             Throw New Exception("Identrega e idudata nao informados")
                         End If
@@ -63,9 +61,9 @@ Partial Public Class frmPrincipal
             ' In PDF mode, the print result is ignored and neither the note nor the fiscal link is
             ' updated.
             If PDF Then
-                impressora.imprimirDANF(nfce, empresaGlobal, configGlobal, url, urlSAT, True)
+                impressora.imprimirDANF(nfce, empresaGlobal, configGlobal, url, urlQrCode, True)
             Else
-                If impressora.imprimirDANF(nfce, empresaGlobal, configGlobal, url, urlSAT, False) Then
+                If impressora.imprimirDANF(nfce, empresaGlobal, configGlobal, url, urlQrCode, False) Then
                     Dim bllVenda As New VendaBLL()
                     nfce.statusEnvio = "S"
                     nfce.impresso = "S"
@@ -229,7 +227,6 @@ Partial Public Class frmPrincipal
     Public Function ConsultarArquivoEstoqueMensal(Recibo As String, IdEstoqueMensal As Int64)
         Try
 
-            Dim xml = New XmlDocument
             Dim Xrecbx = New RespostaBlocoX
 
 
@@ -259,7 +256,6 @@ Partial Public Class frmPrincipal
 
         Try
 
-            Dim xml = New XmlDocument
             Dim Xrecbx = New RespostaBlocoX
 
             ModuleNFCe.WSNFCe.certificado = ModuleNFCe.assinar.ocertificadoGlobal
@@ -269,12 +265,12 @@ Partial Public Class frmPrincipal
             ' becomes "C:\rz\a.zip", the ".zip" written by AssinarArquivoPafEcfReducaoZ.
             If My.Computer.FileSystem.FileExists(Mid(XEcfImprimir.Arquivo, 1, XEcfImprimir.Arquivo.Length - 3) & "zip") Then
 
-                Using streamReader As FileStream = New FileStream(Mid(XEcfImprimir.Arquivo, 1, XEcfImprimir.Arquivo.Length - 3) & "zip", FileMode.Open)
-                    Dim binaryReader As BinaryReader = New BinaryReader(streamReader)
+                Using streamZip As FileStream = New FileStream(Mid(XEcfImprimir.Arquivo, 1, XEcfImprimir.Arquivo.Length - 3) & "zip", FileMode.Open)
+                    Dim binaryReader As BinaryReader = New BinaryReader(streamZip)
                     ' The whole zip is read into memory and sent as base64. If no zip exists, the
                     ' empty string is sent.
-                    zipArquivo = Convert.ToBase64String(binaryReader.ReadBytes(streamReader.Length))
-                    streamReader.Close()
+                    zipArquivo = Convert.ToBase64String(binaryReader.ReadBytes(streamZip.Length))
+                    streamZip.Close()
                 End Using
             End If
             Xrecbx = ModuleNFCe.WSNFCe.EnviarEventoPafECF(zipArquivo, "Reduçao Z", XEcfImprimir.IDECFIMPRIMIR)
@@ -334,7 +330,6 @@ Partial Public Class frmPrincipal
 
         Try
 
-            Dim xml = New XmlDocument
             Dim Xrecbx = New RespostaBlocoX
 
             ModuleNFCe.WSNFCe.certificado = ModuleNFCe.assinar.ocertificadoGlobal
@@ -342,10 +337,10 @@ Partial Public Class frmPrincipal
             Dim zipArquivo As String = ""
             If My.Computer.FileSystem.FileExists(Mid(XEstoqueMensal.Arquivo, 1, XEstoqueMensal.Arquivo.Length - 3) & "zip") Then
 
-                Using streamReader As FileStream = New FileStream(Mid(XEstoqueMensal.Arquivo, 1, XEstoqueMensal.Arquivo.Length - 3) & "zip", FileMode.Open)
-                    Dim binaryReader As BinaryReader = New BinaryReader(streamReader)
-                    zipArquivo = Convert.ToBase64String(binaryReader.ReadBytes(streamReader.Length))
-                    streamReader.Close()
+                Using streamZip As FileStream = New FileStream(Mid(XEstoqueMensal.Arquivo, 1, XEstoqueMensal.Arquivo.Length - 3) & "zip", FileMode.Open)
+                    Dim binaryReader As BinaryReader = New BinaryReader(streamZip)
+                    zipArquivo = Convert.ToBase64String(binaryReader.ReadBytes(streamZip.Length))
+                    streamZip.Close()
                 End Using
             End If
             Xrecbx = ModuleNFCe.WSNFCe.EnviarEventoPafECF(zipArquivo, "Estoque", XEstoqueMensal.IdEstoqueMensal)
@@ -385,7 +380,6 @@ Partial Public Class frmPrincipal
                 conteudo = streamReader.ReadToEnd()
                 streamReader.Close()
 
-                Dim xmlDoc = New XmlDocument()
 
                 Dim documento = New XmlDocument With {
                     .PreserveWhitespace = False
@@ -473,7 +467,6 @@ Partial Public Class frmPrincipal
                 conteudo = streamReader.ReadToEnd()
                 streamReader.Close()
 
-                Dim xmlDoc = New XmlDocument()
 
                 Dim documento = New XmlDocument With {
                     .PreserveWhitespace = False

@@ -13,7 +13,6 @@ Partial Public Class frmPrincipal
         TimerPafEcf.Enabled = False
 
         Try
-            Dim oRegistro As New Types.ECFImprimirType
             Dim bllEcfI As New BLL.ECFImprimirBLL
             Dim oLista As New List(Of Types.ECFImprimirType)
             oLista = bllEcfI.RetornarECFImprimirParaAssinar() 'Retorna as reduções Z pendentes de assinatura
@@ -24,7 +23,7 @@ Partial Public Class frmPrincipal
                     Dim oRespostaBlocoX As New Types.RespostaBlocoX
                     Dim bllResp As New BLL.RespostaBlocoXBLL
                     Dim apagaArquivoReducaoZAno As Boolean = False
-                    Dim buscarQtd200 As Boolean = False
+                    Dim consultarSituacao As Boolean = False
 
                     oRespostaBlocoX.IdEcfImprimir = ecfimprimir.IDECFIMPRIMIR
                     oRespostaBlocoX = bllResp.RetornarRegistroRespostaBlocoX(oRespostaBlocoX)
@@ -33,10 +32,10 @@ Partial Public Class frmPrincipal
                     ' only triggers a status query. Code "1" neither resends nor queries.
                     If oRespostaBlocoX.IdRespostaBlocoX > 0 Then
                         If oRespostaBlocoX.SituacaoProcessamentoCodigo = "0" Then
-                            buscarQtd200 = True
+                            consultarSituacao = True
                         ElseIf oRespostaBlocoX.SituacaoProcessamentoCodigo = "1" Then
                             apagaArquivoReducaoZAno = False
-                            buscarQtd200 = False
+                            consultarSituacao = False
                         ElseIf oRespostaBlocoX.SituacaoProcessamentoCodigo = "2" And ecfimprimir.EnvioSefaz = "X" Then
                             apagaArquivoReducaoZAno = True
                         ElseIf ecfimprimir.EnvioSefaz = "" Or ecfimprimir.EnvioSefaz = "X" Then
@@ -81,7 +80,7 @@ Partial Public Class frmPrincipal
 
                     ' This runs after the branch above, so a "0" response is both signed locally
                     ' and queried. It is saved again only if the query returns True.
-                    If buscarQtd200 Then
+                    If consultarSituacao Then
                         If ConsultarArquivoECFReducaoZ(oRespostaBlocoX.Recibo, ecfimprimir.IDECFIMPRIMIR, empresaGlobal) Then
                             bllEcfI.SalvarECFImprimirAssinado(ecfimprimir)
                         End If
@@ -89,7 +88,6 @@ Partial Public Class frmPrincipal
                 Next
             End If
 
-            Dim oEstoqueM As New Types.EstoqueMensalType
             Dim bllE As New BLL.EstoqueMensalBLL
             Dim oreg As New List(Of Types.EstoqueMensalType)
             oreg = bllE.RetornarEstoqueMensalParaAssinar() 'Retorna os estoques para assinar
@@ -100,7 +98,7 @@ Partial Public Class frmPrincipal
                     Dim oRespostaBlocoX As New Types.RespostaBlocoX
                     Dim bllResp As New BLL.RespostaBlocoXBLL
                     Dim apagaArquivoEstoque As Boolean = False
-                    Dim buscarQtd200 As Boolean = False
+                    Dim consultarSituacao As Boolean = False
 
                     oRespostaBlocoX.IdEstoqueMensal = estoqueM.IdEstoqueMensal
                     oRespostaBlocoX = bllResp.RetornarRegistroRespostaBlocoX(oRespostaBlocoX)
@@ -109,10 +107,10 @@ Partial Public Class frmPrincipal
                     ' every code other than 0 or 1 resends.
                     If oRespostaBlocoX.IdRespostaBlocoX > 0 Then
                         If oRespostaBlocoX.SituacaoProcessamentoCodigo = "0" Then
-                            buscarQtd200 = True
+                            consultarSituacao = True
                         ElseIf oRespostaBlocoX.SituacaoProcessamentoCodigo = "1" Then
                             apagaArquivoEstoque = False
-                            buscarQtd200 = False
+                            consultarSituacao = False
                         ElseIf oRespostaBlocoX.SituacaoProcessamentoCodigo = "2" Then
                             apagaArquivoEstoque = True
                         Else
@@ -144,7 +142,7 @@ Partial Public Class frmPrincipal
                         End If
                     End If
 
-                    If buscarQtd200 Then
+                    If consultarSituacao Then
                         If ConsultarArquivoEstoqueMensal(oRespostaBlocoX.Recibo, estoqueM.IdEstoqueMensal) Then
                             bllE.SalvarEstoqueMensalAssinado(estoqueM)
                         End If
@@ -167,7 +165,6 @@ Partial Public Class frmPrincipal
     Private Sub btnreimpcan_Click(sender As Object, e As EventArgs) Handles btnreimpcan.Click
         Dim impressoraBll As New BLL.impressoraBLL(empresaGlobal)
         Dim nota As New Types.NFe.NFCeType
-        Dim emp As New Types.empresaType
         Try
             ' This needs a selected row with a numeric note number in column 0. Otherwise the
             ' click does nothing. The note is found by its key in column 2.
@@ -182,11 +179,11 @@ Partial Public Class frmPrincipal
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Dim email As New BLL.EmailBll
-        Dim Mas As New System.Net.Mail.MailAddressCollection
+        Dim destinatarios As New System.Net.Mail.MailAddressCollection
         Dim Mensagem, Assunto As String
         Dim email1 As String
-        Dim AA As Attachment
-        Dim ListaAA As New List(Of Attachment)
+        Dim anexo As Attachment
+        Dim anexos As New List(Of Attachment)
         Try
             Dim nota As Types.NFe.NFCeType
             email1 = ""
@@ -197,7 +194,7 @@ Partial Public Class frmPrincipal
                 ' The only check here is non-empty text containing "@". MailAddressCollection.Add
                 ' throws on a malformed address, and the Catch below reports that.
                 If email1.Length > 0 And email1.Contains("@") Then
-                    Mas.Add(email1)
+                    destinatarios.Add(email1)
                     Mensagem = "Segue em anexo emissao PDF da NFCe - " & nota.numNfce & ", emitida no dia (" & nota.data.ToShortDateString & ") pelo estabelecimento ."
                     Assunto = "CUPOM FISCAL NFCE -" & nota.numNfce
                     ' The PDF is attached only when impressaoDANF returns True. The e-mail is sent
@@ -205,10 +202,10 @@ Partial Public Class frmPrincipal
                     If impressaoDANF(nota, True) = True Then
 
                         ' The file is expected at the application folder \NFCE\PDF\<chave>.PDF.
-                        AA = New Attachment(BLL.funcoes.DiretorioAplicativo() & "\NFCE\PDF\" & nota.chave & ".PDF")
-                        ListaAA.Add(AA)
+                        anexo = New Attachment(BLL.funcoes.DiretorioAplicativo() & "\NFCE\PDF\" & nota.chave & ".PDF")
+                        anexos.Add(anexo)
                     End If
-                    If email.Enviar(Mas, Mensagem, Assunto, ListaAA, False, "") = True Then
+                    If email.Enviar(destinatarios, Mensagem, Assunto, anexos, False, "") = True Then
                         MsgBox("Email Enviado com Sucesso!", vbInformation)
                     Else
                         MsgBox("Email não enviado!", vbExclamation)
@@ -232,7 +229,6 @@ Partial Public Class frmPrincipal
     End Sub
 
     Private Sub btnRemover_Click(sender As Object, e As EventArgs) Handles btnRemover.Click
-        Dim bllNfce As New NFCeBLL(empresaGlobal)
         Dim quantidade = 0
         ' Every row in the pending grid is removed, not only the selected ones. The id is read
         ' from column 1.

@@ -13,7 +13,7 @@ Partial Public Class frmPrincipal
     ''' receipt whose printing was requested.
     ''' </summary>
     Private Sub timerEnvio_Tick(sender As Object, e As EventArgs) Handles timerEnvio.Tick
-        Dim nfeType = New NFCeType
+        Dim nfce = New NFCeType
         Try
             ' Stops further ticks while this one runs; the Finally block turns the timer back on
             ' even after a failure, so sending resumes on the next interval.
@@ -28,15 +28,15 @@ Partial Public Class frmPrincipal
             Dim listaNF = nfBLL.selecionarNFCPendenteEnvio(empresaGlobal)
             If listaNF.Count > 0 Then
 
-                nfeType = listaNF.First
+                nfce = listaNF.First
                 ' A receipt that already has a protocol is not transmitted again.
-                If nfeType.protocolo.Trim.Length = 0 Then
-                    transmitirNFCe(nfeType, empresaGlobal, False)
+                If nfce.protocolo.Trim.Length = 0 Then
+                    transmitirNFCe(nfce, empresaGlobal, False)
                 End If
 
             End If
             ' The transmission is over, so an error below is not recorded on that receipt.
-            nfeType = New NFCeType
+            nfce = New NFCeType
 
             ' An exception from one print skips the remaining prints and the cancellation for this
             ' tick.
@@ -45,26 +45,26 @@ Partial Public Class frmPrincipal
             listaNF = nfBLL.selecionarNFCPendenteCancelamento(empresaGlobal)
             If listaNF.Count > 0 Then
 
-                nfeType = listaNF.First
-                cancelamentoNFCe(nfeType, empresaGlobal)
+                nfce = listaNF.First
+                cancelamentoNFCe(nfce, empresaGlobal)
 
             End If
 
             atualizaInfo()
         Catch ex As Exception
-            ' nfeType holds the receipt being transmitted or cancelled, so a failure in either is
+            ' nfce holds the receipt being transmitted or cancelled, so a failure in either is
             ' recorded on it; during the prints it is empty. Only a receipt with a positive id is
             ' marked "N" with the error message.
-            If Not IsNothing(nfeType) Then
-                If nfeType.idNfce > 0 Then
-                    nfeType.statusEnvio = "N"
-                    nfeType.informacoes = ex.Message
-                    nfBLL.atualizarNfce(nfeType)
+            If Not IsNothing(nfce) Then
+                If nfce.idNfce > 0 Then
+                    nfce.statusEnvio = "N"
+                    nfce.informacoes = ex.Message
+                    nfBLL.atualizarNfce(nfce)
                 End If
             End If
 
             log("Exception encontrada. Detalhes: " & ex.Message)
-            log("NumNfce: " & nfeType.numNfce)
+            log("NumNfce: " & nfce.numNfce)
         Finally
             timerEnvio.Enabled = True
         End Try
