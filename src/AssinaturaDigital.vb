@@ -40,7 +40,6 @@ Public Class AssinaturaDigital
 
                 ' Create a new XML document.
                 Dim doc As XmlDocument = New XmlDocument
-                doc = New XmlDocument
 
                 ' Format the document to ignore white spaces.
                 doc.PreserveWhitespace = False
@@ -70,7 +69,6 @@ Public Class AssinaturaDigital
                         ' below and is reported as code -1.
                         signedXml.SigningKey = ocertificadoGlobal.PrivateKey
                         Dim reference As Reference = New Reference()
-                        reference = New Reference()
 
                         ' The attribute name must match "Id" exactly. For example, Id="NFe123"
                         ' gives the URI "#NFe123". With no Id, the empty URI signs the whole
@@ -88,7 +86,6 @@ Public Class AssinaturaDigital
 
                         ' Add an enveloped transformation to the reference.
                         Dim env As XmlDsigEnvelopedSignatureTransform = New XmlDsigEnvelopedSignatureTransform()
-                        env = New XmlDsigEnvelopedSignatureTransform()
 
                         ' The enveloped transform removes the Signature element from the
                         ' digest, so appending it after signing keeps the digest valid.
@@ -96,12 +93,10 @@ Public Class AssinaturaDigital
                         reference.AddTransform(env)
 
                         Dim c14 As XmlDsigC14NTransform = New XmlDsigC14NTransform()
-                        c14 = New XmlDsigC14NTransform()
 
                         reference.AddTransform(c14)
                         signedXml.AddReference(reference)
                         Dim keyInfo As KeyInfo = New KeyInfo()
-                        keyInfo = New KeyInfo()
 
                         keyInfo.AddClause(New KeyInfoX509Data(ocertificadoGlobal))
                         signedXml.KeyInfo = keyInfo
@@ -184,7 +179,6 @@ Public Class AssinaturaDigital
     ''' </summary>
     Public Function SelecionarCertificado(empresa As Types.empresaType, Optional certAuxiliar As Boolean = False, Optional validaVencimento As Boolean = False) As Boolean
         Dim x509 As X509Certificate2
-        Dim x509Store As X509Store = New X509Store()
         Dim Certificados As X509Certificate2Collection = New X509Certificate2Collection()
         Dim foundcert As X509Certificate2Collection = New X509Certificate2Collection() ' Lista total de certificados validos
         Dim digitalsignig As X509Certificate2Collection = New X509Certificate2Collection() ' Lista temporaria com a quantidade expecifica para assinatura

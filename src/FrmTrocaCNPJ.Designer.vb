@@ -31,7 +31,7 @@ Partial Class FrmTrocaCNPJ
         Me.Label4 = New System.Windows.Forms.Label()
         Me.Label5 = New System.Windows.Forms.Label()
         Me.Label6 = New System.Windows.Forms.Label()
-        Me.btnPesquisar = New System.Windows.Forms.Button()
+        Me.btnSalvar = New System.Windows.Forms.Button()
         Me.OpenFileDialog1 = New System.Windows.Forms.OpenFileDialog()
         Me.btnPath = New System.Windows.Forms.Button()
         Me.lblArquivo = New System.Windows.Forms.Label()
@@ -121,17 +121,17 @@ Partial Class FrmTrocaCNPJ
         Me.Label6.TabIndex = 20
         Me.Label6.Text = "Confirmando esta serie e numeração da NFCe."
         '
-        'btnPesquisar
+        'btnSalvar
         '
-        Me.btnPesquisar.BackColor = System.Drawing.Color.SteelBlue
-        Me.btnPesquisar.FlatStyle = System.Windows.Forms.FlatStyle.Flat
-        Me.btnPesquisar.ForeColor = System.Drawing.Color.White
-        Me.btnPesquisar.Location = New System.Drawing.Point(131, 196)
-        Me.btnPesquisar.Name = "btnPesquisar"
-        Me.btnPesquisar.Size = New System.Drawing.Size(136, 36)
-        Me.btnPesquisar.TabIndex = 21
-        Me.btnPesquisar.Text = "Salvar"
-        Me.btnPesquisar.UseVisualStyleBackColor = False
+        Me.btnSalvar.BackColor = System.Drawing.Color.SteelBlue
+        Me.btnSalvar.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.btnSalvar.ForeColor = System.Drawing.Color.White
+        Me.btnSalvar.Location = New System.Drawing.Point(131, 196)
+        Me.btnSalvar.Name = "btnSalvar"
+        Me.btnSalvar.Size = New System.Drawing.Size(136, 36)
+        Me.btnSalvar.TabIndex = 21
+        Me.btnSalvar.Text = "Salvar"
+        Me.btnSalvar.UseVisualStyleBackColor = False
         '
         'OpenFileDialog1
         '
@@ -166,7 +166,7 @@ Partial Class FrmTrocaCNPJ
         Me.ClientSize = New System.Drawing.Size(414, 244)
         Me.Controls.Add(Me.lblArquivo)
         Me.Controls.Add(Me.btnPath)
-        Me.Controls.Add(Me.btnPesquisar)
+        Me.Controls.Add(Me.btnSalvar)
         Me.Controls.Add(Me.Label6)
         Me.Controls.Add(Me.Label5)
         Me.Controls.Add(Me.Label4)
@@ -193,7 +193,7 @@ Partial Class FrmTrocaCNPJ
     Friend WithEvents Label4 As Label
     Friend WithEvents Label5 As Label
     Friend WithEvents Label6 As Label
-    Friend WithEvents btnPesquisar As Button
+    Friend WithEvents btnSalvar As Button
     Friend WithEvents OpenFileDialog1 As OpenFileDialog
     Friend WithEvents btnPath As Button
     Friend WithEvents lblArquivo As Label

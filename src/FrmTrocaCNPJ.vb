@@ -27,7 +27,7 @@ Public Class FrmTrocaCNPJ
         End If
     End Sub
 
-    Private Sub btnPesquisar_Click(sender As Object, e As EventArgs) Handles btnPesquisar.Click
+    Private Sub btnSalvar_Click(sender As Object, e As EventArgs) Handles btnSalvar.Click
         ' "." is the label's initial text, so it means no file was chosen yet. Series and number
         ' must be whole numbers.
         Dim serie, numero As Integer

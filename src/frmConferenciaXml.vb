@@ -143,7 +143,7 @@ Public Class frmConferenciaXml
         Try
 
             Dim chNFce As String = ""
-            Dim cnfck As String = ""
+            Dim cnf As String = ""
             Dim nDv As Integer = 0
 
 
@@ -151,11 +151,11 @@ Public Class frmConferenciaXml
             ' same number and date always give the same key. For example, 2000 * 15 = 30000, which
             ' becomes "00030000". The product is Integer arithmetic, so numbers above about one
             ' million overflow. The catch then shows the message and the function returns Nothing.
-            cnfck = BLL.funcoes.completa((data.Year * numNfce), "0", 8, "L")
+            cnf = BLL.funcoes.completa((data.Year * numNfce), "0", 8, "L")
 
             ' The emission type is 9 when the company is marked in contingency, otherwise 1. The
             ' key only matches the issued one if this flag is the same as it was at issue time.
-            chNFce = geraChave(cnfck, numNfce, serie, empresaGlobal, data, IIf(empresaGlobal.emContingencia.Equals("S"), 9, 1))
+            chNFce = geraChave(cnf, numNfce, serie, empresaGlobal, data, IIf(empresaGlobal.emContingencia.Equals("S"), 9, 1))
             nDv = calculaDV(chNFce)
             chNFce = chNFce & nDv
 
@@ -175,17 +175,15 @@ Public Class frmConferenciaXml
     ''' </summary>
     Function geraChave(cnfRandom As String, numNfce As Integer, serieNfce As String, empresa As Types.empresaType, data As Date, tpemis As Integer, Optional dadosAux As Boolean = False) As String
         Dim gerado As String = ""
-        Dim cuf As String = ""
+        Dim mes_ano As String = ""
 
-        ' Despite its name, cuf holds only the year and month of the date. The UF code comes from
-        ' CODUF.
-        cuf = Format(data, "yyMM")
+        mes_ano = Format(data, "yyMM")
 
         If dadosAux = True Then
-            gerado = CODUF(lojaglobal.UFAux) & cuf & BLL.funcoes.completa(BLL.funcoes.soNro(lojaglobal.CNPJAUX), "0", 14, "L") &
+            gerado = CODUF(lojaglobal.UFAux) & mes_ano & BLL.funcoes.completa(BLL.funcoes.soNro(lojaglobal.CNPJAUX), "0", 14, "L") &
              "65" & BLL.funcoes.completa(serieNfce, "0", 3, "L") & BLL.funcoes.completa(numNfce, "0", 9, "L") & tpemis & cnfRandom
         Else
-            gerado = CODUF(empresa.estado) & cuf & BLL.funcoes.completa(empresa.cnpj, "0", 14, "L") &
+            gerado = CODUF(empresa.estado) & mes_ano & BLL.funcoes.completa(empresa.cnpj, "0", 14, "L") &
              "65" & BLL.funcoes.completa(serieNfce, "0", 3, "L") & BLL.funcoes.completa(numNfce, "0", 9, "L") & tpemis & cnfRandom
         End If
         Return gerado
@@ -282,7 +280,7 @@ Public Class frmConferenciaXml
             Dim invalidos As Integer = 0
             Dim TotCanceladosBD As Decimal = 0
             Dim TotCancelados As Decimal = 0
-            Dim IdCancelados As String = ""
+            Dim chaveXml As String = ""
             Dim TotNota As Decimal = 0
 
 
@@ -290,7 +288,7 @@ Public Class frmConferenciaXml
                 If Path.GetExtension(arquivo).ToUpper = ".XML" Then
 
                     Xml.Load(arquivo)
-                    IdCancelados = ""
+                    chaveXml = ""
 
                     ' An XML declaration has no children. In that case the root is its next
                     ' sibling and Id is read on the root's first child. Without a declaration, Id
@@ -298,10 +296,10 @@ Public Class frmConferenciaXml
                     ' can be compared with chave in the database.
                     If IsNothing(Xml.FirstChild.FirstChild) Then
 
-                        IdCancelados = Xml.FirstChild.NextSibling.FirstChild.Attributes.GetNamedItem("Id").Value.Replace("NFe", "")
+                        chaveXml = Xml.FirstChild.NextSibling.FirstChild.Attributes.GetNamedItem("Id").Value.Replace("NFe", "")
 
                     Else
-                        IdCancelados = Xml.FirstChild.FirstChild.FirstChild.Attributes.GetNamedItem("Id").Value.Replace("NFe", "")
+                        chaveXml = Xml.FirstChild.FirstChild.FirstChild.Attributes.GetNamedItem("Id").Value.Replace("NFe", "")
                     End If
 
                     Dim dataxml As Date = Xml.GetElementsByTagName("dhEmi").Item(0).InnerText
@@ -318,16 +316,16 @@ Public Class frmConferenciaXml
                             validos += 1
                             ' Files whose key has no database record are listed as missing. A
                             ' record with a different amount is listed with both values.
-                            If Not nfcebd.Exists(Function(x) x.chave = IdCancelados) Then
+                            If Not nfcebd.Exists(Function(x) x.chave = chaveXml) Then
                                 dgvNfceAusenteBD.Rows.Add(Xml.GetElementsByTagName("nNF").Item(0).InnerText, Xml.GetElementsByTagName("serie").Item(0).InnerText, Path.GetFileName(arquivo).Replace(".xml", ""), "Nota ausente no Banco Taltatix")
                             End If
 
 
                             For Each n As NFCeType In nfcebd
 
-                                If n.chave = IdCancelados Then
+                                If n.chave = chaveXml Then
                                     If CDec(n.venda.valor) <> Convert.ToDouble(valor, CultureInfo.InvariantCulture) Then
-                                        dgvNfceAusenteBD.Rows.Add(Xml.GetElementsByTagName("nNF").Item(0).InnerText, Xml.GetElementsByTagName("serie").Item(0).InnerText, IdCancelados, "Valores não conferem Valor XMl:" & FormatNumber(Convert.ToDouble(valor, CultureInfo.InvariantCulture), 2) & " Valor BD:" & FormatNumber(n.venda.valor, 2))
+                                        dgvNfceAusenteBD.Rows.Add(Xml.GetElementsByTagName("nNF").Item(0).InnerText, Xml.GetElementsByTagName("serie").Item(0).InnerText, chaveXml, "Valores não conferem Valor XMl:" & FormatNumber(Convert.ToDouble(valor, CultureInfo.InvariantCulture), 2) & " Valor BD:" & FormatNumber(n.venda.valor, 2))
                                     End If
 
                                 End If
@@ -385,13 +383,13 @@ Public Class frmConferenciaXml
             End If
 
 
-            Dim subTotal0 As Decimal = 0
+            Dim subTotalBd As Decimal = 0
 
             lblQtdeArquivoBd.Text = nfcebd.Count
             lblqtdeValidoBd.Text = nfcebd.Count
-            lblsubTotBd.Text = FormatNumber(subTotal0, 2)
+            lblsubTotBd.Text = FormatNumber(subTotalBd, 2)
             lblCancelamentoBD.Text = FormatNumber(TotCanceladosBD, 2)
-            lbltotBD.Text = FormatNumber(subTotal0 - TotCanceladosBD, 2)
+            lbltotBD.Text = FormatNumber(subTotalBd - TotCanceladosBD, 2)
             lblQtdeArquivo.Text = validos + invalidos
             lblvalidoArquivo.Text = validos
             lblInvalidoArquivo.Text = invalidos
@@ -412,12 +410,6 @@ Public Class frmConferenciaXml
     Sub limpaLabelValidador()
 
 
-        lblQtdeArquivo.Text = 0
-        lblvalidoArquivo.Text = 0
-        lblInvalidoArquivo.Text = 0
-        lblSubtotalArquivo.Text = 0.0
-        lblCancelamentoArquivo.Text = 0.0
-        lblTotalArquivo.Text = 0.0
         lblQtdeArquivo.Text = 0
         lblvalidoArquivo.Text = 0
         lblInvalidoArquivo.Text = 0
@@ -477,7 +469,7 @@ Public Class frmConferenciaXml
 
     End Sub
 
-    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles btnCorrigirWebApi.Click
+    Private Sub btnCorrigirWebApi_Click(sender As Object, e As EventArgs) Handles btnCorrigirWebApi.Click
         Dim bllNfce As New BLL.NFCeBLL(empresaGlobal)
         Dim contador As Integer = 0
         Try
@@ -517,11 +509,10 @@ Public Class frmConferenciaXml
     Function ConsultaNFCe(chave As String) As Xml.XmlDocument
         Dim xmlConsulta As String = ""
         Dim xml As New Xml.XmlDocument
-        Dim xmlRetorno As New Xml.XmlDocument
 
         ' Status query in layout 4.00, with the environment taken from the NFC-e configuration.
         xmlConsulta = "<consSitNFe xmlns=""http://www.portalfiscal.inf.br/nfe"" versao=""4.00"">" & _
-                     "<tpAmb>" & configGlobal.tpAmbNFCe.ToString & "</tpAmb>" & _
+                     "<tpAmb>" & configGlobal.tpAmbNFCe & "</tpAmb>" & _
                     "<xServ>CONSULTAR</xServ>" & _
                     "<chNFe>" & chave & "</chNFe>" & _
                     "</consSitNFe>"

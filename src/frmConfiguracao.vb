@@ -19,7 +19,6 @@ Public Class frmConfiguracao
         If empresaGlobal.certificado.Trim.Length > 0 Then
 
             Dim store As New X509Certificates.X509Store
-            Dim collection As New X509Certificates.X509Certificate2Collection
             Dim collectionfiltrada As New X509Certificates.X509Certificate2Collection
             Dim retorno As New X509Certificates.X509Certificate2Collection
             store = New X509Certificates.X509Store("MY", X509Certificates.StoreLocation.CurrentUser)
@@ -82,9 +81,7 @@ Public Class frmConfiguracao
     ''' </summary>
     Private Function selecionaNomeCertificado(Optional principal As Boolean = False) As String
 
-        Dim oCertificado As New System.Security.Cryptography.X509Certificates.X509Certificate2
         Dim store As New X509Certificates.X509Store
-        Dim collection As New X509Certificates.X509Certificate2Collection
         Dim collectionfiltrada As New X509Certificates.X509Certificate2Collection
         Dim retorno As New X509Certificates.X509Certificate2Collection
         Dim certificado = ""
@@ -329,7 +326,7 @@ Public Class frmConfiguracao
         End If
     End Sub
 
-    Private Sub btnLoja_Click(sender As Object, e As EventArgs) Handles btnCadLojaAux2.Click
+    Private Sub btnCadLojaAux2_Click(sender As Object, e As EventArgs) Handles btnCadLojaAux2.Click
         cadLojaAuxiliar()
     End Sub
 

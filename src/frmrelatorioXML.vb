@@ -186,11 +186,11 @@ Public Class frmrelatorioXML
         If txtCaminho.Text <> "" Then
             Dim xmls As System.Collections.ObjectModel.ReadOnlyCollection(Of String) = My.Computer.FileSystem.GetFiles(txtCaminho.Text)
             Dim xttNFE As XmlDocument = New XmlDocument
-            Dim _slave As Integer = 0
-            Dim NFCeBLL As New NFCeBLL(empresaGlobal)
+            Dim corrigidos As Integer = 0
+            Dim bllNfce As New NFCeBLL(empresaGlobal)
             For Each arqxml As String In xmls
                 Dim itens As New List(Of itemType)
-                Dim xml As New NFCeType
+                Dim nota As New NFCeType
                 Dim formpgtoList As New List(Of pgtoCupom)
                 ' Progress -2 sets the bar's maximum to the file count, and this runs once per
                 ' file.
@@ -202,25 +202,25 @@ Public Class frmrelatorioXML
                         ' The contingency entry time dhCont is used as the sale date when it is
                         ' present. Otherwise dhEmi is used.
                         If xttNFE.GetElementsByTagName("dhCont").Count > 0 Then
-                            xml.data = xttNFE.GetElementsByTagName("dhCont").Item(0).InnerText
+                            nota.data = xttNFE.GetElementsByTagName("dhCont").Item(0).InnerText
                         Else
-                            xml.data = xttNFE.GetElementsByTagName("dhEmi").Item(0).InnerText
+                            nota.data = xttNFE.GetElementsByTagName("dhEmi").Item(0).InnerText
                         End If
-                        xml.venda = Replace(xttNFE.GetElementsByTagName("vNF").Item(0).InnerText, ".", ",")
-                        xml.serieNfce = CInt(xttNFE.GetElementsByTagName("serie").Item(0).InnerText)
-                        xml.numNfce = CInt(xttNFE.GetElementsByTagName("nNF").Item(0).InnerText)
+                        nota.venda = Replace(xttNFE.GetElementsByTagName("vNF").Item(0).InnerText, ".", ",")
+                        nota.serieNfce = CInt(xttNFE.GetElementsByTagName("serie").Item(0).InnerText)
+                        nota.numNfce = CInt(xttNFE.GetElementsByTagName("nNF").Item(0).InnerText)
                         ' The infNFe Id attribute with the "NFe" text removed becomes the key.
-                        xml.chave = Replace(xttNFE.GetElementsByTagName("infNFe").Item(0).Attributes.GetNamedItem("Id").Value, "NFe", "")
+                        nota.chave = Replace(xttNFE.GetElementsByTagName("infNFe").Item(0).Attributes.GetNamedItem("Id").Value, "NFe", "")
                         ' Protocol and receipt both take nProt. Without nProt, both keep their
                         ' initial values.
                         If xttNFE.GetElementsByTagName("nProt").Count > 0 Then
-                            xml.protocolo = xttNFE.GetElementsByTagName("nProt").Item(0).InnerText
-                            xml.recibo = xttNFE.GetElementsByTagName("nProt").Item(0).InnerText
+                            nota.protocolo = xttNFE.GetElementsByTagName("nProt").Item(0).InnerText
+                            nota.recibo = xttNFE.GetElementsByTagName("nProt").Item(0).InnerText
                         End If
-                        xml.arquivo = arqxml
-                        Dim xmlString As String = xttNFE.OuterXml.ToString
+                        nota.arquivo = arqxml
+                        Dim xmlString As String = xttNFE.OuterXml
                         Dim xmlbyte As Byte() = System.Text.Encoding.UTF8.GetBytes(xmlString)
-                        xml.xml = xmlbyte
+                        nota.xml = xmlbyte
                         For Each linha In xttNFE.GetElementsByTagName("prod")
                             Dim item As New itemType
                             ' Only items whose product code is above zero, or not a number, get
@@ -246,16 +246,16 @@ Public Class frmrelatorioXML
                         ' The last argument of CorrigeVendaNFCe follows chkInsereXML. Progress
                         ' advances only when the call returns True.
                         If chkInsereXML.Checked Then
-                            Dim CorrigirXML As Boolean = NFCeBLL.CorrigeVendaNFCe(itens, xml, formpgtoList, empresaGlobal, True)
+                            Dim CorrigirXML As Boolean = bllNfce.CorrigeVendaNFCe(itens, nota, formpgtoList, empresaGlobal, True)
                             If CorrigirXML Then
-                                _slave += 1
+                                corrigidos += 1
                                 backgroundThread.ReportProgress(-1, 1)
 
                             End If
                         Else
-                            Dim CorrigirXML As Boolean = NFCeBLL.CorrigeVendaNFCe(itens, xml, formpgtoList, empresaGlobal, False)
+                            Dim CorrigirXML As Boolean = bllNfce.CorrigeVendaNFCe(itens, nota, formpgtoList, empresaGlobal, False)
                             If CorrigirXML Then
-                                _slave += 1
+                                corrigidos += 1
                                 backgroundThread.ReportProgress(-1, 1)
                             End If
                         End If
@@ -267,34 +267,34 @@ Public Class frmrelatorioXML
         Else
             If chkemContingencia.Checked Then
                 Dim nfceList As New List(Of NFCeType)
-                Dim nfce As New NFCeBLL(empresaGlobal)
-                nfceList = nfce.selecionarNFCPendenteConciliacao(empresaGlobal, True)
+                Dim bllNfce As New NFCeBLL(empresaGlobal)
+                nfceList = bllNfce.selecionarNFCPendenteConciliacao(empresaGlobal, True)
                 backgroundThread.ReportProgress(-2, nfceList.Count)
                 For Each item In nfceList
                     ' Only invoices with an empty key get a new one.
                     If item.chave.Length = 0 Then
-                        Dim bEmissaoPrevia As Boolean = item.emissaoAux.Equals("S")
+                        Dim aux As Boolean = item.emissaoAux.Equals("S")
                         Dim vChave = ""
-                        Dim nIncrem = ""
+                        Dim cnf = ""
                         Dim cDV = ""
 
                         ' The invoice number is fetched again for the series before the key is
                         ' built.
-                        item.numNfce = nfce.PegarNumnfce(item.serieNfce)
-                        ' nIncrem is the current year times the invoice number, passed to
+                        item.numNfce = bllNfce.PegarNumnfce(item.serieNfce)
+                        ' cnf is the current year times the invoice number, passed to
                         ' funcoes.completa with "0" as fill, length 8 and "L".
-                        nIncrem = BLL.funcoes.completa((Now.Year * item.numNfce), "0"c, 8, "L")
+                        cnf = BLL.funcoes.completa((Now.Year * item.numNfce), "0"c, 8, "L")
 
                         ' The emission type argument is 9 when emContingencia is "S" and 1
                         ' otherwise.
-                        vChave = frmPrincipal.geraChave(nIncrem, item.numNfce, item.serieNfce, empresaGlobal, item.data, IIf(item.emContingencia.Equals("S"), 9, 1), bEmissaoPrevia)
+                        vChave = frmPrincipal.geraChave(cnf, item.numNfce, item.serieNfce, empresaGlobal, item.data, IIf(item.emContingencia.Equals("S"), 9, 1), aux)
                         cDV = frmPrincipal.calculaDV(vChave)
                         ' The check digit is computed over the key without it and then appended.
                         vChave = vChave & cDV
                         item.chave = vChave
 
                         If item.chave.Length > 0 Then
-                            nfce.CorrigeEmContingencia(item)
+                            bllNfce.CorrigeEmContingencia(item)
                             backgroundThread.ReportProgress(-1, 1)
                         End If
                     End If

@@ -115,7 +115,7 @@ Public Class FerramentasTests
         grade.Rows.Add(0, True, 7, "41261211222333000181650010000000071000141824", "x")
         grade.Rows.Add(0, False, 8, "41261211222333000181650010000000081000162089", "x")
         Assert.Equal({"Valor da Venda Nº 7 :", "Data da Venda Nº 7 :", "Protocolo Nº 7 :", "Foram corrigidos 1 Arquivos Nfce!"},
-                     Clicar(tela, "Button3_Click", {"12,34", hoje, "241260000000444"}))
+                     Clicar(tela, "btnCorrigirWebApi_Click", {"12,34", hoje, "241260000000444"}))
         Assert.Equal($"41261211222333000181650010000000071000141824 241260000000444 {Today:yyyy-MM-dd} 00:00:00 12.34 S",
                      Banco.Sql("SELECT chave, protocolo, data, valor, statusenvio FROM nfce WHERE numnfce = 7 AND serienfce = 1").Replace(vbTab, " "))
         Assert.Equal("0", Banco.Sql("SELECT COUNT(*) FROM nfce WHERE numnfce = 8"))
@@ -196,12 +196,12 @@ Public Class FerramentasTests
         File.WriteAllText(documento, "Novo CNPJ")
         Dim tela As New FrmTrocaCNPJ(empresa)
         Campo(tela, "txtSerie").Text = "3"
-        Assert.Equal({"Favor preencher os campos corretamente e Anexar o arquivo!"}, Clicar(tela, "btnPesquisar_Click"))
+        Assert.Equal({"Favor preencher os campos corretamente e Anexar o arquivo!"}, Clicar(tela, "btnSalvar_Click"))
         Campo(tela, "txtNumero").Text = "um"
         Campo(tela, "lblArquivo").Text = documento
-        Assert.Equal({"Favor preencher os campos corretamente e Anexar o arquivo!"}, Clicar(tela, "btnPesquisar_Click"))
+        Assert.Equal({"Favor preencher os campos corretamente e Anexar o arquivo!"}, Clicar(tela, "btnSalvar_Click"))
         Campo(tela, "txtNumero").Text = "1"
-        Assert.Empty(Clicar(tela, "btnPesquisar_Click"))
+        Assert.Empty(Clicar(tela, "btnSalvar_Click"))
         Assert.True(FrmTrocaCNPJ.Feito)
         Assert.Equal("3 1 S Novo CNPJ 3 1", Banco.Sql("SELECT t.serie, t.numnfce, t.feito, t.arquivo, e.serienfce, e.numnfce FROM troca_cnpj t, empresa e WHERE t.id = 2").Replace(vbTab, " "))
         Dim anexos As New FrmAnexos
