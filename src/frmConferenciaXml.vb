@@ -278,7 +278,7 @@ Public Class frmConferenciaXml
             Dim Xml As New Xml.XmlDocument
             Dim validos As Integer = 0
             Dim invalidos As Integer = 0
-            Dim TotCanceladosBD As Decimal = 0
+            Dim TotCanceladosBD As Decimal = nfcebd.Where(Function(n) n.statusCancelamento = "S").Sum(Function(n) CDec(n.venda.valor))
             Dim TotCancelados As Decimal = 0
             Dim chaveXml As String = ""
             Dim TotNota As Decimal = 0
@@ -383,7 +383,7 @@ Public Class frmConferenciaXml
             End If
 
 
-            Dim subTotalBd As Decimal = 0
+            Dim subTotalBd As Decimal = nfcebd.Sum(Function(n) CDec(n.venda.valor))
 
             lblQtdeArquivoBd.Text = nfcebd.Count
             lblqtdeValidoBd.Text = nfcebd.Count

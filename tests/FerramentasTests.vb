@@ -123,7 +123,7 @@ Public Class FerramentasTests
 
     <Fact>
     Public Sub ContadorConfereAPastaComOBancoEListaAsDiferencas()
-        Banco.Sql($"UPDATE nfce SET protocolo = 'P', numnfce = idnfce, serienfce = 1; UPDATE nfce SET chave = '{Chave(1)}' WHERE idnfce = 1; UPDATE nfce SET chave = '{Chave(2)}' WHERE idnfce = 2")
+        Banco.Sql($"UPDATE nfce SET protocolo = 'P', numnfce = idnfce, serienfce = 1; UPDATE nfce SET chave = '{Chave(1)}' WHERE idnfce = 1; UPDATE nfce SET chave = '{Chave(2)}' WHERE idnfce = 2; UPDATE nfce SET statuscancelamento = 'S' WHERE idnfce = 3")
         File.WriteAllText(Path.Combine(pasta, "a.xml"), NotaXml(Chave(1), 1, "20.50"))
         File.WriteAllText(Path.Combine(pasta, "b.xml"), NotaXml(Chave(2), 2, "30.00"))
         File.WriteAllText(Path.Combine(pasta, "c.xml"), NotaXml(Chave(99), 99, "5.00"))
@@ -134,7 +134,8 @@ Public Class FerramentasTests
         Campo(tela, "txtDataInicioValidador").Text = hoje
         Campo(tela, "txtDataFinalValidador").Text = hoje
         Assert.Empty(Clicar(tela, "BtnValidar_Click"))
-        Assert.Equal({"4", "3", "1", "55,50", "3"}, {"lblQtdeArquivo", "lblvalidoArquivo", "lblInvalidoArquivo", "lblTotalArquivo", "lblQtdeArquivoBd"}.Select(Function(l) Campo(tela, l).Text))
+        Assert.Equal({"4", "3", "1", "55,50", "3", "67,50", "16,00", "51,50"}, {"lblQtdeArquivo", "lblvalidoArquivo", "lblInvalidoArquivo", "lblTotalArquivo", "lblQtdeArquivoBd",
+                     "lblsubTotBd", "lblCancelamentoBD", "lbltotBD"}.Select(Function(l) Campo(tela, l).Text))
         Assert.Equal({"Arquivo Xml inválido", "Nota ausente no Banco Taltatix", "Valores não conferem Valor XMl:30,00 Valor BD:31,00"},
                      CType(Campo(tela, "dgvNfceAusenteBD"), DataGridView).Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(3).Value)).OrderBy(Function(t) t))
     End Sub
